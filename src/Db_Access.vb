@@ -1,14 +1,5 @@
 Module Db_Access
 
-	Public Declare Function GetPrivateProfileString Lib "kernel32" Alias "GetPrivateProfileStringA" ( _
-	 ByVal lpApplicationName As String, _
-	 ByVal lpKeyName As String, _
-	 ByVal lpDefault As String, _
-	 ByVal lpReturnedString As String, _
-	 ByVal nSize As Integer, _
-	 ByVal lpFileName As String) As Integer
-
-
 	Public Declare Function WritePrivateProfileString Lib "kernel32" Alias "WritePrivateProfileStringA" ( _
 	 ByVal lpApplicationName As String, _
 	 ByVal lpKeyName As String, _

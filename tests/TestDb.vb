@@ -1,0 +1,35 @@
+Imports MySqlConnector
+
+<Assembly: CollectionBehavior(CollectionBehavior.CollectionPerAssembly)>
+
+''' <summary>Direct access to the test database (the shipped INI's), to set up rows and check what the code wrote.</summary>
+Public Module TestDb
+
+    Public Function ConnectionString() As String
+        Dim buffer As String = StrDup(128, " ")
+        Dim n As Integer = GetPrivateProfileString("DATABASE", "OLEDBSTRING", "", buffer, 128, Application.StartupPath & "\Ini\WebPit.ini")
+        Return buffer.Substring(0, n)
+    End Function
+
+    Public Sub Exec(ByVal sql As String, ParamArray values() As Object)
+        Using cn As New MySqlConnection(ConnectionString()), cmd As New MySqlCommand(sql, cn)
+            cn.Open()
+            For Each v As Object In values
+                cmd.Parameters.Add(New MySqlParameter With {.Value = v})
+            Next
+            cmd.ExecuteNonQuery()
+        End Using
+    End Sub
+
+    ''' <summary>The first column of the first row, or Nothing when no row matches.</summary>
+    Public Function Scalar(ByVal sql As String, ParamArray values() As Object) As Object
+        Using cn As New MySqlConnection(ConnectionString()), cmd As New MySqlCommand(sql, cn)
+            cn.Open()
+            For Each v As Object In values
+                cmd.Parameters.Add(New MySqlParameter With {.Value = v})
+            Next
+            Return cmd.ExecuteScalar()
+        End Using
+    End Function
+
+End Module
