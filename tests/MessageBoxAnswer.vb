@@ -1,8 +1,10 @@
+Imports System.Collections.Generic
 Imports System.Reflection
 
 ''' <summary>
-''' Answers the next message box shown on the test's thread with the given button and keeps its
-''' caption, text, buttons and icon kind (read from Mono's MessageBoxForm).
+''' Answers every message box that opens while it lives with the given button, on whatever thread
+''' the box runs, and keeps what each showed (read from Mono's MessageBoxForm): the last box's
+''' caption, text, buttons and icon kind, and the texts of all of them.
 ''' </summary>
 Public Class MessageBoxAnswer
     Implements IDisposable
@@ -11,24 +13,36 @@ Public Class MessageBoxAnswer
     Public Text As String
     Public Buttons As MessageBoxButtons
     Public Icon As String
-    Private ReadOnly Timer As New System.Windows.Forms.Timer With {.Interval = 50}
+    Public ReadOnly Texts As New List(Of String)
+    Private ReadOnly Answered As New HashSet(Of Form)
+    Private ReadOnly Timer As Threading.Timer
 
     Public Sub New(ByVal Reply As DialogResult)
-        AddHandler Timer.Tick,
-            Sub()
-                For Each f As Form In Application.OpenForms
-                    If f.GetType().Name = "MessageBoxForm" Then
-                        Timer.Stop()
-                        Caption = f.Text
-                        Text = CStr(Field(f, "msgbox_text"))
-                        Buttons = CType(Field(f, "msgbox_buttons"), MessageBoxButtons)
-                        Icon = Field(f, "alert_type").ToString()
-                        f.DialogResult = Reply
-                        Exit For
-                    End If
-                Next
-            End Sub
-        Timer.Start()
+        Timer = New Threading.Timer(Sub() Look(Reply), Nothing, 50, 50)
+    End Sub
+
+    Private Sub Look(ByVal Reply As DialogResult)
+        SyncLock Answered
+            Try
+            For Each f As Form In Application.OpenForms.Cast(Of Form)().ToArray()
+                If f.GetType().Name = "MessageBoxForm" AndAlso f.IsHandleCreated AndAlso Answered.Add(f) Then
+                    f.BeginInvoke(New MethodInvoker(
+                        Sub()
+                            Caption = f.Text
+                            Text = CStr(Field(f, "msgbox_text"))
+                            Buttons = CType(Field(f, "msgbox_buttons"), MessageBoxButtons)
+                            Icon = Field(f, "alert_type").ToString()
+                            SyncLock Texts
+                                Texts.Add(Text)
+                            End SyncLock
+                            f.DialogResult = Reply
+                        End Sub))
+                End If
+            Next
+            Catch ex As InvalidOperationException
+                ' The list of open forms changed while it was read; the next tick looks again.
+            End Try
+        End SyncLock
     End Sub
 
     Private Shared Function Field(ByVal f As Form, ByVal name As String) As Object
