@@ -11,23 +11,14 @@ Public Module TestDb
         Return buffer.Substring(0, n)
     End Function
 
-    Public Sub Exec(ByVal sql As String, ParamArray values() As Object)
-        Using cn As New MySqlConnection(ConnectionString()), cmd As New MySqlCommand(sql, cn)
-            cn.Open()
-            For Each v As Object In values
-                cmd.Parameters.Add(New MySqlParameter With {.Value = v})
-            Next
-            cmd.ExecuteNonQuery()
-        End Using
+    Public Sub Exec(ByVal sql As String)
+        Scalar(sql)
     End Sub
 
     ''' <summary>The first column of the first row, or Nothing when no row matches.</summary>
-    Public Function Scalar(ByVal sql As String, ParamArray values() As Object) As Object
+    Public Function Scalar(ByVal sql As String) As Object
         Using cn As New MySqlConnection(ConnectionString()), cmd As New MySqlCommand(sql, cn)
             cn.Open()
-            For Each v As Object In values
-                cmd.Parameters.Add(New MySqlParameter With {.Value = v})
-            Next
             Return cmd.ExecuteScalar()
         End Using
     End Function
