@@ -101,23 +101,21 @@ Namespace Global.ADODB
 
         ''' <summary>Source is a SQL string or a Command; the cursor and lock types are accepted as ADO takes them.</summary>
         Public Sub Open(ByVal Source As Object, Optional ByVal ActiveConnection As Connection = Nothing, Optional ByVal CursorType As CursorTypeEnum = CursorTypeEnum.adOpenKeyset, Optional ByVal LockType As LockTypeEnum = LockTypeEnum.adLockOptimistic, Optional ByVal Options As Integer = -1)
-            Dim cmd As New MySqlCommand
+            Dim sql As String
+            Dim values As New List(Of Object)
             If TypeOf Source Is Command Then
                 Dim src As Command = DirectCast(Source, Command)
                 ActiveConnection = src.ActiveConnection
-                cmd.CommandText = src.CommandText
-                For Each p As Parameter In src.Parameters
-                    cmd.Parameters.Add(New MySqlParameter With {.Value = p.Value})
-                Next
+                sql = src.CommandText
+                values = src.Parameters.ConvertAll(Function(p) p.Value)
             Else
-                cmd.CommandText = CStr(Source)
+                sql = CStr(Source)
             End If
             Db = ActiveConnection.Db
-            cmd.Connection = Db
             Table = New DataTable
             Keys.Clear()
             BaseTable = Nothing
-            Using reader As MySqlDataReader = cmd.ExecuteReader()
+            Using cmd As MySqlCommand = NewCommand(sql, values), reader As MySqlDataReader = cmd.ExecuteReader()
                 For Each col As DataRow In reader.GetSchemaTable().Rows
                     If Not IsDBNull(col("BaseTableName")) AndAlso CStr(col("BaseTableName")) <> "" Then BaseTable = CStr(col("BaseTableName"))
                     If Not IsDBNull(col("IsKey")) AndAlso CBool(col("IsKey")) Then Keys.Add(CStr(col("BaseColumnName")))
@@ -125,10 +123,10 @@ Namespace Global.ADODB
                 For i As Integer = 0 To reader.FieldCount - 1
                     Table.Columns.Add(reader.GetName(i), reader.GetFieldType(i))
                 Next
-                Dim values(reader.FieldCount - 1) As Object
+                Dim row(reader.FieldCount - 1) As Object
                 While reader.Read()
-                    reader.GetValues(values)
-                    Table.Rows.Add(values)
+                    reader.GetValues(row)
+                    Table.Rows.Add(row)
                 End While
             End Using
             Table.AcceptChanges()
@@ -183,22 +181,21 @@ Namespace Global.ADODB
         ''' <summary>Deletes the current row from the table at once; the cursor then stands on the row after it.</summary>
         Public Sub Delete(Optional ByVal AffectRecords As AffectEnum = AffectEnum.adAffectCurrent)
             Dim row As DataRow = CurrentRow()
-            Run("DELETE FROM `" & BaseTable & "`" & KeyWhere(row), KeyValues(row))
+            Run("DELETE FROM `" & BaseTable & "`" & KeyWhere(), KeyValues(row))
             Table.Rows.Remove(row)
         End Sub
 
         ''' <summary>Writes every new or changed row back: an INSERT of the fields that were set, or an UPDATE of the changed ones.</summary>
         Public Sub Update()
             For Each row As DataRow In Table.Rows
+                If row.RowState = DataRowState.Unchanged Then Continue For
                 Dim cols As New List(Of String)
                 Dim values As New List(Of Object)
                 For Each col As DataColumn In Table.Columns
                     If row.RowState = DataRowState.Added Then
                         If IsDBNull(row(col)) Then Continue For
-                    ElseIf row.RowState = DataRowState.Modified Then
-                        If Object.Equals(row(col, DataRowVersion.Original), row(col)) Then Continue For
-                    Else
-                        Exit For
+                    ElseIf Object.Equals(row(col, DataRowVersion.Original), row(col)) Then
+                        Continue For
                     End If
                     cols.Add("`" & col.ColumnName & "`")
                     values.Add(row(col))
@@ -207,13 +204,13 @@ Namespace Global.ADODB
                     Run("INSERT INTO `" & BaseTable & "` (" & String.Join(",", cols) & ") VALUES (" & String.Join(",", cols.ConvertAll(Function(c) "?")) & ")", values)
                 ElseIf cols.Count > 0 Then
                     values.AddRange(KeyValues(row))
-                    Run("UPDATE `" & BaseTable & "` SET " & String.Join(",", cols.ConvertAll(Function(c) c & "=?")) & KeyWhere(row), values)
+                    Run("UPDATE `" & BaseTable & "` SET " & String.Join(",", cols.ConvertAll(Function(c) c & "=?")) & KeyWhere(), values)
                 End If
                 row.AcceptChanges()
             Next
         End Sub
 
-        Private Function KeyWhere(ByVal row As DataRow) As String
+        Private Function KeyWhere() As String
             If Keys.Count = 0 Then Throw New InvalidOperationException("The table " & BaseTable & " has no primary key to write a row back by.")
             Return " WHERE " & String.Join(" AND ", Keys.ConvertAll(Function(k) "`" & k & "`=?"))
         End Function
@@ -223,11 +220,16 @@ Namespace Global.ADODB
             Return Keys.ConvertAll(Function(k) row(k, version))
         End Function
 
+        Private Function NewCommand(ByVal Sql As String, ByVal Values As List(Of Object)) As MySqlCommand
+            Dim cmd As New MySqlCommand(Sql, Db)
+            For Each v As Object In Values
+                cmd.Parameters.Add(New MySqlParameter With {.Value = v})
+            Next
+            Return cmd
+        End Function
+
         Private Sub Run(ByVal Sql As String, ByVal Values As List(Of Object))
-            Using cmd As New MySqlCommand(Sql, Db)
-                For Each v As Object In Values
-                    cmd.Parameters.Add(New MySqlParameter With {.Value = v})
-                Next
+            Using cmd As MySqlCommand = NewCommand(Sql, Values)
                 cmd.ExecuteNonQuery()
             End Using
         End Sub
