@@ -24,21 +24,21 @@ Public Class MessageBoxAnswer
     Private Sub Look(ByVal Reply As DialogResult)
         SyncLock Answered
             Try
-            For Each f As Form In Application.OpenForms.Cast(Of Form)().ToArray()
-                If f.GetType().Name = "MessageBoxForm" AndAlso f.IsHandleCreated AndAlso Answered.Add(f) Then
-                    f.BeginInvoke(New MethodInvoker(
-                        Sub()
-                            Caption = f.Text
-                            Text = CStr(Field(f, "msgbox_text"))
-                            Buttons = CType(Field(f, "msgbox_buttons"), MessageBoxButtons)
-                            Icon = Field(f, "alert_type").ToString()
-                            SyncLock Texts
-                                Texts.Add(Text)
-                            End SyncLock
-                            f.DialogResult = Reply
-                        End Sub))
-                End If
-            Next
+                For Each f As Form In Application.OpenForms.Cast(Of Form)().ToArray()
+                    If f.GetType().Name = "MessageBoxForm" AndAlso f.IsHandleCreated AndAlso Answered.Add(f) Then
+                        f.BeginInvoke(New MethodInvoker(
+                            Sub()
+                                Caption = f.Text
+                                Text = CStr(Field(f, "msgbox_text"))
+                                Buttons = CType(Field(f, "msgbox_buttons"), MessageBoxButtons)
+                                Icon = Field(f, "alert_type").ToString()
+                                SyncLock Texts
+                                    Texts.Add(Text)
+                                End SyncLock
+                                f.DialogResult = Reply
+                            End Sub))
+                    End If
+                Next
             Catch ex As InvalidOperationException
                 ' The list of open forms changed while it was read; the next tick looks again.
             End Try
