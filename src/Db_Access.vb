@@ -44,8 +44,9 @@ Module Db_Access
 			Cn.Open(connStr.Substring(0, ret))
 			Return True
 		Catch
-			' Any failure, including Open, lands here. Cn may then be left holding the new,
-			' unopened connection.
+			' Any failure, including Open, lands here. Cn goes back to Nothing, so the next caller
+			' that finds no connection connects again.
+			Cn = Nothing
 			Return False
 		End Try
 	End Function

@@ -32,9 +32,7 @@ Partial Public Class Form1
         Me.Cursor = Cursors.WaitCursor
         RecCnt = 0
 
-        Getmaster()
-
-        MsgBox("完了")
+        If Getmaster() Then MsgBox("完了")
 
         Me.Cursor = Cursors.Default
         Button1.Enabled = True
@@ -65,7 +63,7 @@ Partial Public Class Form1
     End Sub
 
 
-    Private Sub Getmaster()
+    Private Function Getmaster() As Boolean
 
         Dim UflgLocal As Boolean = False
 
@@ -75,7 +73,7 @@ Partial Public Class Form1
 
             If Db_Access.Cn Is Nothing Then
                 If Not (Db_Access.Dbo_Connect()) Then
-                    Exit Sub
+                    Exit Function
                 End If
                 ' Marks a connection opened here so only that one is closed; the Load-time
                 ' connection stays open until Closing.
@@ -87,12 +85,14 @@ Partial Public Class Form1
             Call SetJusho()
 
             If UflgLocal Then Call Db_Access.Dbo_Close()
+            Getmaster = True
 
         Catch ex As System.Exception
             Call dialogCommon.errorCatchDialog(ex, MY_PROC_NAME)
+            If UflgLocal Then Call Db_Access.Dbo_Close()
         End Try
 
-    End Sub
+    End Function
 
     Private Sub SetJusho()
 
@@ -183,13 +183,18 @@ Partial Public Class Form1
             FileClose()
 
             ' Reached only after every record is written; any exception skips the delete, so the
-            ' file stays for a rerun.
+            ' file stays for a rerun, and goes on to Getmaster, which shows it.
             IO.File.Delete(wFile)
 
         Catch ex As System.IO.FileNotFoundException
-            Exit Sub
+            Throw
         Catch ex As System.Exception
-            Exit Sub
+            FileClose(wHandl)
+            If Not wRs Is Nothing AndAlso wRs.State = ADODB.ObjectStateEnum.adStateOpen Then
+                If wRs.EditMode <> ADODB.EditModeEnum.adEditNone Then wRs.CancelUpdate()
+                wRs.Close()
+            End If
+            Throw
         End Try
 
     End Sub

@@ -30,6 +30,17 @@ Namespace Global.ADODB
         adAffectCurrent = 1
     End Enum
 
+    Public Enum ObjectStateEnum
+        adStateClosed = 0
+        adStateOpen = 1
+    End Enum
+
+    Public Enum EditModeEnum
+        adEditNone = 0
+        adEditInProgress = 1
+        adEditAdd = 2
+    End Enum
+
     Public Class Connection
         Friend Db As MySqlConnection
 
@@ -135,6 +146,30 @@ Namespace Global.ADODB
 
         Public Sub Close()
             Table = Nothing
+        End Sub
+
+        Public ReadOnly Property State() As Integer
+            Get
+                Return If(Table Is Nothing, ObjectStateEnum.adStateClosed, ObjectStateEnum.adStateOpen)
+            End Get
+        End Property
+
+        ''' <summary>Whether the current row holds a new row or changes that Update has not written yet.</summary>
+        Public ReadOnly Property EditMode() As EditModeEnum
+            Get
+                If EOF Then Return EditModeEnum.adEditNone
+                Select Case CurrentRow().RowState
+                    Case DataRowState.Added : Return EditModeEnum.adEditAdd
+                    Case DataRowState.Modified : Return EditModeEnum.adEditInProgress
+                    Case Else : Return EditModeEnum.adEditNone
+                End Select
+            End Get
+        End Property
+
+        ''' <summary>Drops the changes not yet written: a new row goes, a changed one gets back its read values.</summary>
+        Public Sub CancelUpdate()
+            Table.RejectChanges()
+            Position = Math.Min(Position, Table.Rows.Count)
         End Sub
 
         Public ReadOnly Property EOF() As Boolean

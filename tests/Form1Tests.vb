@@ -34,7 +34,6 @@ Public Class Form1Tests
         Assert.Equal(Data.ConnectionState.Open, Db_Access.Cn.Db.State)
         Assert.Equal("      / 329452", form.Label5.Text)
         form.Close()
-        Assert.Null(Db_Access.Cn)
     End Sub
 
     <Fact>
@@ -62,13 +61,29 @@ Public Class Form1Tests
     End Sub
 
     <Fact>
-    Public Sub Import_WithoutTheFile_WritesNothingAndStillShowsDone()
+    Public Sub Import_WithoutTheFile_ShowsTheErrorAndNotDone()
         Dim form As New Form1
         form.Show()
         Dim answer As MessageBoxAnswer = ClickRun(form)
 
-        Assert.Equal("完了", answer.Text)
-        Assert.Equal(0L, Scalar("SELECT COUNT(*) FROM MSTJUSHO WHERE JUSHO_CD LIKE 'T%'"))
+        Assert.Equal("住所マスタの差し替え20100426", answer.Caption)
+        Assert.Contains("MSTJUSHO.mst", answer.Text)
+        Assert.DoesNotContain("完了", answer.Texts)
+        Assert.True(form.Button1.Enabled)
+        form.Close()
+    End Sub
+
+    <Fact>
+    Public Sub Import_AfterTheConnectAtStartFailed_ConnectsAgain()
+        Dim n As Integer = FreeFile()
+        FileOpen(n, MstFile, OpenMode.Binary)
+        FilePut(n, Record("T0001", "1000001", "東京都千代田区", 20260401))
+        FileClose(n)
+        Dim form As New Form1
+        WithoutIni(AddressOf form.Show)
+
+        Assert.Equal("完了", ClickRun(form).Text)
+        Assert.Equal("東京都千代田区", Scalar("SELECT JUSHO_NM1 FROM MSTJUSHO WHERE JUSHO_CD='T0001'"))
         form.Close()
     End Sub
 

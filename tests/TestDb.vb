@@ -23,4 +23,15 @@ Public Module TestDb
         End Using
     End Function
 
+    ''' <summary>Runs action with the shipped INI moved aside, so Dbo_Connect fails, and puts it back.</summary>
+    Public Sub WithoutIni(ByVal action As Action)
+        Dim ini As String = IO.Path.Combine(Application.StartupPath, "Ini", "WebPit.ini")
+        IO.File.Move(ini, ini & ".off")
+        Try
+            action()
+        Finally
+            IO.File.Move(ini & ".off", ini)
+        End Try
+    End Sub
+
 End Module
