@@ -72,6 +72,19 @@ Module Db_Access
 
 	End Sub
 	'------------------------------------------------------------------
+	' Name			    ： Rs_Close
+	' Description	    ： エラーで開いたままのレコードセットを、未確定の編集を取り消して閉じる
+	' Parameters	    ： rs (Nothing・クローズ済みなら何もしない)
+	' Returns		    ： None, None
+	'------------------------------------------------------------------
+	Public Sub Rs_Close(ByVal rs As ADODB.Recordset)
+		If rs Is Nothing Then Exit Sub
+		If rs.State = ADODB.ObjectStateEnum.adStateOpen Then
+			If rs.EditMode <> ADODB.EditModeEnum.adEditNone Then rs.CancelUpdate()
+			rs.Close()
+		End If
+	End Sub
+	'------------------------------------------------------------------
 	' Name			    ： Back_Menu
 	' Description	    ： メニュー画面を起動する
 	' Parameters	    ： なし

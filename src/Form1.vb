@@ -190,10 +190,7 @@ Partial Public Class Form1
             Throw
         Catch ex As System.Exception
             FileClose(wHandl)
-            If Not wRs Is Nothing AndAlso wRs.State = ADODB.ObjectStateEnum.adStateOpen Then
-                If wRs.EditMode <> ADODB.EditModeEnum.adEditNone Then wRs.CancelUpdate()
-                wRs.Close()
-            End If
+            Call Db_Access.Rs_Close(wRs)
             Throw
         End Try
 

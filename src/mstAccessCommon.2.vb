@@ -22,12 +22,13 @@ Partial Public Class mstAccessCommon
             ' This is True only when this call opened the connection itself. A connection the
             ' caller already holds is left open on every path.
             Dim Conn As Boolean = False
+            Dim Rs As Recordset
 
             Try
 
                 If Db_Access.Cn Is Nothing Then
                     If Not Db_Access.Dbo_Connect() Then
-                        Return 0
+                        Return 99
                     End If
                     Conn = True
                 End If
@@ -38,7 +39,7 @@ Partial Public Class mstAccessCommon
                 strSQL = "SELECT * FROM MSTKOKYAKU" & _
                             " WHERE KOKYAKU_CD = " & Str(mKOKYAKU_CD) & " "
 
-                Dim Rs As Recordset = New Recordset
+                Rs = New Recordset
                 ' A keyset cursor with a pessimistic lock lets the same recordset write MNT_FLG
                 ' back with Update.
                 Rs.Open(strSQL, Db_Access.Cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic, -1)
@@ -151,6 +152,7 @@ Partial Public Class mstAccessCommon
             Catch ex As Exception
                 ' The error is shown to the user here, so callers only need to act on the 99.
                 dialogCommon.errorCatchDialog(ex, "")
+                Db_Access.Rs_Close(Rs)
 
                 If Conn Then
                     Db_Access.Dbo_Close()

@@ -296,6 +296,7 @@ Partial Public Class mstAccessCommon
                 ' The error is reported here and not rethrown, so callers see only the False
                 ' result.
                 errorCatchDialog(ex, "")
+                Db_Access.Rs_Close(rs)
 
                 ' Only a connection this call opened is closed, as in the normal path.
                 If blnDBOpen Then
@@ -358,6 +359,7 @@ Partial Public Class mstAccessCommon
 
                 ' As in Toroku, the error is shown and swallowed, and the caller gets only False.
                 errorCatchDialog(ex, "")
+                Db_Access.Rs_Close(rs)
 
                 If blnDBOpen Then
                     Db_Access.Dbo_Close()

@@ -172,7 +172,7 @@ Partial Public Class mstAccessCommon
 			
 			' Claims the record for editing through MNT_FLG. Returns 1 when this call set the flag
 			' and 2 when the flag was already set. When no record exists, it adds one and returns
-			' 0. A record marked deleted returns 99, the same value as an error.
+			' 0. A record marked deleted and not held returns 99, the same value as an error.
 			Dim RecodeSelect As Recordset
 			Dim strSelect As String
 			Dim AlreadyConnected As Boolean
@@ -184,7 +184,7 @@ Partial Public Class mstAccessCommon
 				'２重オープン回避
 				If Db_Access.Cn Is Nothing Then
 					If Db_Access.Dbo_Connect() = False Then
-						HAITASansho = False
+						HAITASansho = 99
 						Exit Function
 					Else
 						AlreadyConnected = True
@@ -271,8 +271,9 @@ Partial Public Class mstAccessCommon
 					mKS_SB = RecodeSelect.Fields(nKS_SB).Value
 					
 					' This check comes before the MNT_FLG test, so a record marked deleted is
-					' never flagged as being edited.
-					If mKS_SB = 9 Then
+					' never flagged as being edited. A held one, such as the placeholder another
+					' user's call added, goes on to that test and gets 2.
+					If mKS_SB = 9 And mMNT_FLG <> 1 Then
 						HAITASansho = 99
 						RecodeSelect.Close()
 						RecodeSelect = Nothing
@@ -329,6 +330,7 @@ Partial Public Class mstAccessCommon
 			Catch excp As Exception 
 				
 				dialogCommon.errorCatchDialog(excp, "")
+				Db_Access.Rs_Close(RecodeSelect)
 				If AlreadyConnected = True Then
 					Db_Access.Dbo_Close()
 				End If

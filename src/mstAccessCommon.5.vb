@@ -85,8 +85,8 @@ Partial Public Class mstAccessCommon
             ' The connection is closed at the end only if this method opened it. A connection that
             ' was already open on Db_Access.Cn is left open for the caller.
             Dim ConFlg As Boolean = False
+            Dim rsIn As Recordset
             Try
-                Dim rsIn As Recordset
                 Dim strSQL As String
 
                 Toroku = True
@@ -207,6 +207,7 @@ Partial Public Class mstAccessCommon
                 ' Every error is shown in a dialog and turned into a False result, so callers
                 ' never receive the exception.
                 Call dialogCommon.errorCatchDialog(ex, "")
+                Call Db_Access.Rs_Close(rsIn)
                 Toroku = False
             Finally
                 'DB切断
@@ -431,8 +432,8 @@ Partial Public Class mstAccessCommon
         'DB接続確認後マスターを登録する
         Public Function Toroku(ByVal torokuFlg As mstAccessCommon.trkFlg) As Boolean
             Dim ConFlg As Boolean = False
+            Dim rsIn As Recordset
             Try
-                Dim rsIn As Recordset
                 Dim strSQL As String
 
                 Toroku = True
@@ -496,6 +497,7 @@ Partial Public Class mstAccessCommon
                 If ConFlg Then Db_Access.Dbo_Close()
 
             Catch ex As Exception
+                Call Db_Access.Rs_Close(rsIn)
                 Call dialogCommon.errorCatchDialog(ex, "")
                 ' The connection is closed here as well, so a connection this method opened does
                 ' not stay open after an error.

@@ -133,9 +133,9 @@ Partial Public Class mstAccessCommon
                         idx = idx + 1
                         rs.MoveNext()
                     Loop
-                    rs.Close()
-                    rs = Nothing
                 End If
+                rs.Close()
+                rs = Nothing
             Catch ex As Exception
                 Call errorCatchDialog(ex, "")
             Finally
@@ -499,12 +499,12 @@ Partial Public Class mstAccessCommon
                         idx = idx + 1
                         rs.MoveNext()
                     Loop
-                    rs.Close()
-                    rs = Nothing
+                End If
+                rs.Close()
+                rs = Nothing
 
-                    If OwnCn Then
-                        Db_Access.Dbo_Close()
-                    End If
+                If OwnCn Then
+                    Db_Access.Dbo_Close()
                 End If
             Catch ex As Exception
                 Call errorCatchDialog(ex, instr)

@@ -176,6 +176,7 @@ Partial Public Class mstAccessCommon
                 If mConnect Then Call Dbo_Close()
             Catch oExcept As Exception
                 errorCatchDialog(oExcept, "")
+                Call Rs_Close(Rs_MEI)
                 If mConnect Then Call Dbo_Close()
                 Toroku = False
             End Try

@@ -324,6 +324,7 @@ Partial Public Class mstAccessCommon
                 ' The exception goes to errorCatchDialog and is not rethrown, so callers see only
                 ' the False result.
                 Call errorCatchDialog(ex, "")
+                Call Rs_Close(Rs)
 
                 If SysCn = True Then Call Dbo_Close()
 
@@ -384,6 +385,7 @@ Partial Public Class mstAccessCommon
 
                 ' Same handling as in Toroku; the caller sees only False.
                 Call errorCatchDialog(ex, "")
+                Call Rs_Close(Rs)
 
                 If SysCn = True Then Call Dbo_Close()
 
@@ -502,6 +504,7 @@ Partial Public Class mstAccessCommon
 
                 ' Handled here rather than rethrown; the caller sees only 99.
                 Call errorCatchDialog(ex, "")
+                Call Rs_Close(Rs)
 
                 If SysCn = True Then Call Dbo_Close()
 

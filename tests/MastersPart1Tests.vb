@@ -76,7 +76,7 @@ Public Class MastersPart1Tests
         Dim s As New mstSHARYO_Access With {.mSHARYO_CD = 9002}
         Assert.Equal(CByte(0), s.HAITASansho())
         Assert.Equal("9|1", Scalar("SELECT CONCAT_WS('|',KS_SB,MNT_FLG) FROM MSTSHARYO WHERE SHARYO_CD=9002"))
-        Assert.Equal(CByte(99), New mstSHARYO_Access With {.mSHARYO_CD = 9002}.HAITASansho())
+        Assert.Equal(CByte(2), New mstSHARYO_Access With {.mSHARYO_CD = 9002}.HAITASansho())
         Assert.True(s.Haita_Reset(0))
         Assert.Null(Scalar("SELECT SHARYO_CD FROM MSTSHARYO WHERE SHARYO_CD=9002"))
 
@@ -87,6 +87,15 @@ Public Class MastersPart1Tests
         Assert.Equal(CByte(2), New mstSHARYO_Access With {.mSHARYO_CD = 9003}.HAITASansho())
         Assert.True(first.Haita_Reset(1))
         Assert.Equal(0, CInt(Scalar("SELECT MNT_FLG FROM MSTSHARYO WHERE SHARYO_CD=9003")))
+    End Sub
+
+    <Fact>
+    Public Sub EditLock_WhenConnectingFails_ReturnsTheErrorCode()
+        Db_Access.Dbo_Close()
+        WithoutIni(Sub()
+                       Assert.Equal(CByte(99), New mstKOKYAKU_Access With {.mKOKYAKU_CD = 9004}.HAITASansho())
+                       Assert.Equal(CByte(99), New mstSHARYO_Access With {.mSHARYO_CD = 9004}.HAITASansho())
+                   End Sub)
     End Sub
 
     <Fact>
