@@ -314,6 +314,7 @@ Partial Public Class mstAccessCommon
 
             Catch ex As Exception
                 errorCatchDialog(ex, "")
+                Sakujo = False
             Finally
                 If dboFlg Then
                     Db_Access.Dbo_Close()
@@ -361,6 +362,7 @@ Partial Public Class mstAccessCommon
 
             Catch ex As Exception
                 errorCatchDialog(ex, "")
+                Sansho = sanshoError.errorOther
             Finally
                 If dboFlg Then
                     Db_Access.Dbo_Close()
@@ -446,6 +448,7 @@ Partial Public Class mstAccessCommon
                 End If
             Catch ex As Exception
                 errorCatchDialog(ex, "")
+                recCnt = 0
                 If dboFlg Then
                     Call Db_Access.Dbo_Close()
                 End If
@@ -459,12 +462,12 @@ Partial Public Class mstAccessCommon
         End Property
 
         ''' <summary>
-        ''' Returns Nothing for an index at or past mRecordCount, and whenever no records were
-        ''' loaded.
+        ''' Returns Nothing for a negative index or one at or past mRecordCount, and whenever no
+        ''' records were loaded.
         ''' </summary>
         Default Public ReadOnly Property GetRecordI(ByVal recIndex As Integer) As mmTEBUN
             Get
-                If recCnt > 0 And recIndex < recCnt Then Return AllmTEBUN(recIndex)
+                If recCnt > 0 And recIndex >= 0 And recIndex < recCnt Then Return AllmTEBUN(recIndex)
                 Return Nothing
             End Get
         End Property
@@ -608,6 +611,7 @@ Partial Public Class mstAccessCommon
 
             Catch ex As Exception
                 errorCatchDialog(ex, "")
+                Sakujo = False
             Finally
                 If dboFlg Then
                     Db_Access.Dbo_Close()

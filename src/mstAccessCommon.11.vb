@@ -55,6 +55,7 @@ Partial Public Class mstAccessCommon
 
             Catch ex As Exception
                 Call errorCatchDialog(ex, "")
+                Sansho = sanshoError.errorOther
             Finally
                 ' Close only a connection this call opened. A connection the caller already had
                 ' stays open. An Exit Function taken before openOK is set still passes through
@@ -256,6 +257,7 @@ Partial Public Class mstAccessCommon
         ''' </summary>
         Public Function Sansho() As sanshoError
             Dim openOK As Boolean = False
+            Dim rst As ADODB.Recordset
 
             Try
                 Sansho = sanshoError.errorNothing
@@ -269,7 +271,6 @@ Partial Public Class mstAccessCommon
                     openOK = True
                 End If
 
-                Dim rst As ADODB.Recordset
                 Dim strSQL As String = "Select * From MSTWEGTAX Where " & _
                                                 "WEGTAX_KBN=" & CStr(mWEGTAX_KBN) & " And " & _
                                                 "JJ_CD=" & CStr(mJJ_CD) & " And " & _
@@ -300,6 +301,7 @@ Partial Public Class mstAccessCommon
 
             Catch ex As Exception
                 Call errorCatchDialog(ex, "")
+                Call Db_Access.Rs_Close(rst)
                 Sansho = sanshoError.errorOther
             Finally
                 If openOK Then

@@ -477,7 +477,7 @@ Partial Public Class mstAccessCommon
 		
 		''' <summary>
 		''' Loads every non-deleted inspection period once, at construction. A failed connection or
-		''' read leaves an empty or partial list, and a failed read also shows the error dialog.
+		''' read leaves an empty list, and a failed read also shows the error dialog.
 		''' </summary>
 		Public Sub New()
 			MyBase.New()
@@ -525,16 +525,17 @@ Partial Public Class mstAccessCommon
 						i = i + 1
 						OrSet.MoveNext()
 					Loop 
-					OrSet.Close()
-					OrSet = Nothing
-					If Cn Then
-						Db_Access.Dbo_Close()
-					End If
+				End If
+				OrSet.Close()
+				OrSet = Nothing
+				If Cn Then
+					Db_Access.Dbo_Close()
 				End If
 			Catch e As Exception
-				' If reading stops partway, recCnt keeps the full count while slots from the
-				' failing row onward stay Nothing.
+				' If reading stops partway, recCnt goes back to 0, so no slot that stayed
+				' Nothing is handed out.
 				Call dialogCommon.errorCatchDialog(e, "")
+				recCnt = 0
 				If Cn Then
 					Db_Access.Dbo_Close()
 				End If
@@ -552,9 +553,9 @@ Partial Public Class mstAccessCommon
 		
 		Default ReadOnly Property GetRecordI(ByVal recIndex As Integer) As mmSHAKEN
 			Get
-				' An index at or past the count, or any index when the list is empty, gives
-				' Nothing instead of raising.
-				If recCnt > 0 And recIndex < recCnt Then
+				' A negative index (-1 from GetRecordPK), an index at or past the count, or any
+				' index when the list is empty, gives Nothing instead of raising.
+				If recCnt > 0 And recIndex >= 0 And recIndex < recCnt Then
 					GetRecordI = AllmSHAKEN(recIndex)
 				Else
 					GetRecordI = Nothing

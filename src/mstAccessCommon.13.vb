@@ -44,8 +44,8 @@ Partial Public Class mstAccessCommon
                     Do While rs.EOF = False
                         AllmHKNCOMP(cntr) = New mmHKNCOMP
                         ' A null column, or a code outside the Byte range, throws here. The error
-                        ' is shown through the dialog, and recCnt keeps the full count even though
-                        ' later slots stay Nothing.
+                        ' is shown through the dialog, and recCnt goes back to 0, so the list is
+                        ' empty rather than holding slots that stay Nothing.
                         AllmHKNCOMP(cntr).mHKNCOMP_CD = CType(rs.Fields(nHKNCOMP_CD).Value, Byte)
                         AllmHKNCOMP(cntr).mHKNCOMP_NM = CType(rs.Fields(nHKNCOMP_NM).Value, String)
                         AllmHKNCOMP(cntr).mHKNCOMP_RYAKU = CType(rs.Fields(nHKNCOMP_RYAKU).Value, String)
@@ -60,14 +60,15 @@ Partial Public Class mstAccessCommon
                         cntr = cntr + 1
                         rs.MoveNext()
                     Loop
-                    rs.Close()
-                    rs = Nothing
-                    If sCN = True Then
-                        Db_Access.Dbo_Close()
-                    End If
+                End If
+                rs.Close()
+                rs = Nothing
+                If sCN = True Then
+                    Db_Access.Dbo_Close()
                 End If
             Catch ex As Exception
                 dialogCommon.errorCatchDialog(ex, "")
+                recCnt = 0
                 If sCN = True Then
                     Db_Access.Dbo_Close()
                 End If
@@ -79,11 +80,11 @@ Partial Public Class mstAccessCommon
             End Get
         End Property
         ''' <summary>
-        ''' Returns Nothing when nothing was loaded or the index is at or past recCnt.
+        ''' Returns Nothing when nothing was loaded or the index is negative or at or past recCnt.
         ''' </summary>
         Default Public ReadOnly Property GetRecordI(ByVal recIndex As Integer) As mmHKNCOMP
             Get
-                If (recCnt > 0) And (recIndex < recCnt) Then
+                If (recCnt > 0) And (recIndex >= 0) And (recIndex < recCnt) Then
                     Return AllmHKNCOMP(recIndex)
                 Else
                     Return Nothing
@@ -435,11 +436,12 @@ Partial Public Class mstAccessCommon
                     End If
                     rs.Close()
                     rs = Nothing
+                    If Toroku = False Then Exit Do
 
                     Dim i As Short
                     ' The item rows are replaced as a whole: all old rows are deleted, then the
-                    ' current array is inserted. This step runs whatever the result of the header
-                    ' step was. A count of 0 leaves the layout with no items.
+                    ' current array is inserted. This step runs only when the header step was
+                    ' accepted. A count of 0 leaves the layout with no items.
                     sql = "Delete From MSTLISTCTRLI Where LIST_NO = '" & Replace(mLIST_NO, "'", "''") & "'"
                     Db_Access.Cn.Execute(sql)
 

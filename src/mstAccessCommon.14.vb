@@ -91,8 +91,8 @@ Partial Public Class mstAccessCommon
                 Sql = "Select * From MSTLISTCTRLI Where LIST_NO = '" & Replace(Me.mLIST_NO, "'", "''") & "'"
                 Rs = New ADODB.Recordset
                 Rs.Open(Sql, Db_Access.Cn, CursorTypeEnum.adOpenDynamic, LockTypeEnum.adLockOptimistic)
-                ' When there are no item rows, neither mLISTCTRL_ITEM_CNT nor mLISTCTRL_ITEM is
-                ' reset, so both keep whatever they held before this call.
+                ' When there are no item rows, mLISTCTRL_ITEM_CNT goes back to 0 and mLISTCTRL_ITEM
+                ' to one empty entry, as on a new object, so no items of an earlier call remain.
                 If (Not Rs.EOF) Then
                     '取得値をセット
                     Rs.MoveLast()
@@ -126,6 +126,8 @@ Partial Public Class mstAccessCommon
                     Loop
                     Rs.Close() : Rs = Nothing
                 Else
+                    Me.mLISTCTRL_ITEM_CNT = 0
+                    ReDim Me.mLISTCTRL_ITEM(0)
                     Rs.Close() : Rs = Nothing
                 End If
 

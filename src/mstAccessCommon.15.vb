@@ -42,8 +42,8 @@ Partial Public Class mstAccessCommon
 
 			'一件参照
 
+			Dim strRecord As ADODB.Recordset
 			Try
-				Dim strRecord As ADODB.Recordset
 				Dim strSQL As String
 
 				r = sanshoError.errorNothing
@@ -245,6 +245,7 @@ Partial Public Class mstAccessCommon
 				' A dialog is shown before returning, so callers should not show a second one for
 				' errorOther.
 				Call dialogCommon.errorCatchDialog(ex, "")
+				Call Db_Access.Rs_Close(strRecord)
 				r = sanshoError.errorOther
 
 			Finally
@@ -303,8 +304,8 @@ Partial Public Class mstAccessCommon
 		Public Function Toroku(torokuFlg As trkFlg) As Boolean
 			Dim flgDbConnect As Boolean = False
 			Dim r As Boolean
+			Dim strRecord As ADODB.Recordset
 			Try
-				Dim strRecord As ADODB.Recordset
 				Dim strSQL As String
 
 				r = True
@@ -375,6 +376,7 @@ Partial Public Class mstAccessCommon
 
 			Catch ex As Exception
 				Call dialogCommon.errorCatchDialog(ex, "")
+				Call Db_Access.Rs_Close(strRecord)
 				r = False
 			Finally
 				If flgDbConnect = True Then
@@ -393,8 +395,8 @@ Partial Public Class mstAccessCommon
 			'一件参照
 			Dim flgDbConnect As Boolean = False
 			Dim r As sanshoError
+			Dim strRecord As ADODB.Recordset
 			Try
-				Dim strRecord As ADODB.Recordset
 				Dim strSQL As String
 
 				r = sanshoError.errorNothing
@@ -443,6 +445,7 @@ Partial Public Class mstAccessCommon
 
 			Catch ex As Exception
 				Call dialogCommon.errorCatchDialog(ex, "")
+				Call Db_Access.Rs_Close(strRecord)
 				r = sanshoError.errorOther
 			Finally
 				If flgDbConnect = True Then

@@ -138,6 +138,7 @@ Partial Public Class mstAccessCommon
                 rs = Nothing
             Catch ex As Exception
                 Call errorCatchDialog(ex, "")
+                recCnt = 0
             Finally
                 If OwnCn Then
                     Db_Access.Dbo_Close()
@@ -167,10 +168,10 @@ Partial Public Class mstAccessCommon
         '*****************************************************************************************************************
         Default Public ReadOnly Property GetRecordI(ByVal recIndex As Integer) As mmSHAMEI
             Get
-                ' Any index at or past recCnt, and every index when nothing was loaded, yields
-                ' Nothing instead of raising a bound error, so callers must check the result for
-                ' Nothing.
-                If recCnt > 0 And recIndex < recCnt Then
+                ' A negative index, any index at or past recCnt, and every index when nothing was
+                ' loaded, yields Nothing instead of raising a bound error, so callers must check the
+                ' result for Nothing.
+                If recCnt > 0 And recIndex >= 0 And recIndex < recCnt Then
                     GetRecordI = AllmSHAMEI(recIndex)
                 Else
                     GetRecordI = Nothing
@@ -508,6 +509,7 @@ Partial Public Class mstAccessCommon
                 End If
             Catch ex As Exception
                 Call errorCatchDialog(ex, instr)
+                recCnt = 0
                 If OwnCn Then
                     Db_Access.Dbo_Close()
                 End If
@@ -536,7 +538,7 @@ Partial Public Class mstAccessCommon
         '*****************************************************************************************************************
         Default Public ReadOnly Property GetRecordI(ByVal recIndex As Integer) As mmTANTO
             Get
-                If recCnt > 0 And recIndex < recCnt Then
+                If recCnt > 0 And recIndex >= 0 And recIndex < recCnt Then
                     GetRecordI = AllmTANTO(recIndex)
                 Else
                     GetRecordI = Nothing

@@ -375,6 +375,7 @@ Partial Public Class mstAccessCommon
 
             Catch oExcept As Exception
                 errorCatchDialog(oExcept, "")
+                recCnt = 0
                 If mConnect Then Call Dbo_Close()
 
             End Try
@@ -390,9 +391,10 @@ Partial Public Class mstAccessCommon
 
         Default Public ReadOnly Property GetRecordI(ByVal recIndex As Integer) As mmMEISHO
             Get
-                ' An index at or past the count gives Nothing rather than an out-of-range error.
+                ' A negative index, or one at or past the count, gives Nothing rather than an
+                ' out-of-range error.
                 ' An empty list always gives Nothing.
-                If recCnt > 0 And recIndex < recCnt Then
+                If recCnt > 0 And recIndex >= 0 And recIndex < recCnt Then
                     Return AllmMEISHO(recIndex)
                 Else
                     Return Nothing

@@ -455,6 +455,9 @@ Partial Public Class mstAccessCommon
                     '後始末
                     rs.Close()
                     rs = Nothing
+                    If DBconect = True Then
+                        Db_Access.Dbo_Close()
+                    End If
                     Exit Function
                 ElseIf rs.Fields("CNTI").Value > 1 Then
                     'コードに枝番が複数ある=>エラー
@@ -462,6 +465,9 @@ Partial Public Class mstAccessCommon
                     '後始末
                     rs.Close()
                     rs = Nothing
+                    If DBconect = True Then
+                        Db_Access.Dbo_Close()
+                    End If
                     Exit Function
                 Else
                     '一件

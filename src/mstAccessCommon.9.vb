@@ -647,6 +647,14 @@ Partial Public Class mstAccessCommon
                 rs.Close()
                 rs = Nothing
 
+                ' A refused header writes no item rows.
+                If Toroku = False Then
+                    If fConnect Then
+                        Call Db_Access.Dbo_Close()
+                    End If
+                    Exit Function
+                End If
+
                 'サブ部の行数分ループ
                 For P1 = 0 To mSETSAGYO_ITEM_CNT - 1
 

@@ -263,6 +263,13 @@ Public Class MastersPart1Tests
     End Sub
 
     <Fact>
+    Public Sub Sagyo_SanshoNoEda_ClosesTheConnectionItOpened()
+        Db_Access.Dbo_Close()
+        Assert.Equal(mstSAGYO_Access.sanshoFlexError.errorNoData, New mstSAGYO_Access With {.mSAGYO_CD = 9006}.Sansho_NoEda())
+        Assert.Null(Db_Access.Cn)
+    End Sub
+
+    <Fact>
     Public Sub Toroku_InsertOnAnExistingKeyAndUpdateOnAMissingOneWriteNothing()
         AssertTorokuRules(Function(f, nm) New mstKOKYAKU_Access With {.mKOKYAKU_CD = 9009, .mKOKYAKU_NM1 = nm}.Toroku(f),
                           Function() Scalar("SELECT KOKYAKU_NM1 FROM MSTKOKYAKU WHERE KOKYAKU_CD=9009"))

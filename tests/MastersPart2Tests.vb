@@ -77,6 +77,9 @@ Public Class MastersPart2Tests
 
         Assert.True(r.Sakujo())
         Assert.Equal(sanshoError.errorDelData, New mstSETSAGYO_Access With {.mSETSAGYO_CD = 9001}.Sansho())
+        s.mSETSAGYO_ITEM(1).mSAGYO_CD = 300
+        Assert.False(s.Toroku(trkFlg.torokuAuto))
+        Assert.Equal(200, CInt(Scalar("SELECT SAGYO_CD FROM MSTSETSAGYOI WHERE SETSAGYO_CD=9001 AND TUBAN=2")))
         Assert.True(r.Sakujo_Item())
         Assert.Equal(0L, Scalar("SELECT COUNT(*) FROM MSTSETSAGYOI WHERE SETSAGYO_CD=9001"))
     End Sub
@@ -114,6 +117,20 @@ Public Class MastersPart2Tests
 
         Assert.True(r.Sakujo())
         Assert.Equal(sanshoError.errorDelData, r.Sansho())
+    End Sub
+
+    <Fact>
+    Public Sub Tebun_Bankinmei_OnALostConnection_ReportFailure()
+        Assert.True(New mstTEBUN_Access With {.mTEBUN_CD = 203}.Toroku(trkFlg.torokuInsert))
+        Assert.True(New mstBANKINMEI_Access With {.mBANKINMEI_CD = 9002}.Toroku(trkFlg.torokuInsert))
+        Exec("KILL " & Db_Access.Cn.Db.ServerThread)
+
+        Assert.False(New mstTEBUN_Access With {.mTEBUN_CD = 203}.Sakujo())
+        Assert.Equal(sanshoError.errorOther, New mstTEBUN_Access With {.mTEBUN_CD = 203}.Sansho())
+        Assert.False(New mstBANKINMEI_Access With {.mBANKINMEI_CD = 9002}.Sakujo())
+        Assert.Equal(sanshoError.errorOther, New mstBANKINMEI_Access With {.mBANKINMEI_CD = 9002}.Sansho())
+        Assert.Equal(4, Boxes.Texts.Count)
+        Boxes.Texts.Clear()
     End Sub
 
     <Fact>
