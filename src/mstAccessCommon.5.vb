@@ -354,7 +354,7 @@ Partial Public Class mstAccessCommon
                 Dim rsIn As Recordset
                 Dim strSQL As String
 
-                ' Starts at 0 so that an empty result and the exception path both report 0.
+                ' Starts at 0, the result for an empty result.
                 getKsRk_Count = 0
 
                 'DB接続
@@ -380,7 +380,7 @@ Partial Public Class mstAccessCommon
                     ' fetched, and MoveFirst goes back so the single-row case reads the first row.
                     rsIn.MoveLast()
                     ' CByte throws when more than 255 active rows match, and the catch below then
-                    ' leaves the result at 0, the same value as "no active rows".
+                    ' returns 99, as for a failed connection.
                     getKsRk_Count = CByte(rsIn.RecordCount)
                     rsIn.MoveFirst()
                     ' The branch number is copied back only when exactly one active variant
@@ -394,9 +394,9 @@ Partial Public Class mstAccessCommon
 
 
             Catch ex As Exception
-                ' No result is set here, so the value stays at whatever was assigned before the
-                ' failure, normally 0.
+                ' 99, as for a failed connection, so a failure is not read as a count.
                 Call dialogCommon.errorCatchDialog(ex, "")
+                getKsRk_Count = 99
             Finally
                 'DB切断
                 If ConFlg Then Db_Access.Dbo_Close()

@@ -120,7 +120,7 @@ Public Class MastersPart2Tests
     End Sub
 
     <Fact>
-    Public Sub Tebun_Bankinmei_OnALostConnection_ReportFailure()
+    Public Sub LookupsAndDeletes_OnALostConnection_ReportFailure()
         Assert.True(New mstTEBUN_Access With {.mTEBUN_CD = 203}.Toroku(trkFlg.torokuInsert))
         Assert.True(New mstBANKINMEI_Access With {.mBANKINMEI_CD = 9002}.Toroku(trkFlg.torokuInsert))
         Exec("KILL " & Db_Access.Cn.Db.ServerThread)
@@ -129,7 +129,8 @@ Public Class MastersPart2Tests
         Assert.Equal(sanshoError.errorOther, New mstTEBUN_Access With {.mTEBUN_CD = 203}.Sansho())
         Assert.False(New mstBANKINMEI_Access With {.mBANKINMEI_CD = 9002}.Sakujo())
         Assert.Equal(sanshoError.errorOther, New mstBANKINMEI_Access With {.mBANKINMEI_CD = 9002}.Sansho())
-        Assert.Equal(4, Boxes.Texts.Count)
+        Assert.Equal(CByte(99), New mstSHIRUI_Access With {.mKATA_NO = 9001, .mRUI_NO = 1}.getKsRk_Count())
+        Assert.Equal(5, Boxes.Texts.Count)
         Boxes.Texts.Clear()
     End Sub
 
