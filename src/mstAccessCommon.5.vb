@@ -354,7 +354,7 @@ Partial Public Class mstAccessCommon
                 Dim rsIn As Recordset
                 Dim strSQL As String
 
-                ' Starts at 0, the result for an empty result.
+                ' Starts at 0, the result when no active row matches.
                 getKsRk_Count = 0
 
                 'DB接続
