@@ -34,6 +34,7 @@ Public Class Form1Tests
         Assert.Equal(Data.ConnectionState.Open, Db_Access.Cn.Db.State)
         Assert.Equal("      / 329452", form.Label5.Text)
         form.Close()
+        Assert.Null(Db_Access.Cn)
     End Sub
 
     <Fact>
@@ -69,6 +70,7 @@ Public Class Form1Tests
         Assert.Equal("住所マスタの差し替え20100426", answer.Caption)
         Assert.Contains("MSTJUSHO.mst", answer.Text)
         Assert.DoesNotContain("完了", answer.Texts)
+        Assert.Equal(0L, Scalar("SELECT COUNT(*) FROM MSTJUSHO WHERE JUSHO_CD LIKE 'T%'"))
         Assert.True(form.Button1.Enabled)
         form.Close()
     End Sub
