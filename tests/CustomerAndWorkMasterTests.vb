@@ -1,5 +1,5 @@
 ''' <summary>mstAccessCommon's classes for the customer, vehicle, name, staff, address, part and work masters.</summary>
-Public Class MastersPart1Tests
+Public Class CustomerAndWorkMasterTests
     Inherits MasterTest
 
     Public Sub New()

@@ -1,5 +1,5 @@
 ''' <summary>mstAccessCommon's classes for the group, set-work, fee, tax, insurance, layout and system masters.</summary>
-Public Class MastersPart2Tests
+Public Class FeeAndSystemMasterTests
     Inherits MasterTest
 
     Public Sub New()
