@@ -48,7 +48,7 @@ Partial Public Class mstAccessCommon
 
                     ' The members are already filled from the deleted row, so a caller receiving
                     ' errorDelData still sees its values.
-                    If mKS_SB = 9 Then Sansho = sanshoError.errorDelData
+                    If mKS_SB = KS_SB_DEL Then Sansho = sanshoError.errorDelData
                 End If
                 rst.Close()
                 rst = Nothing
@@ -169,7 +169,7 @@ Partial Public Class mstAccessCommon
                     If torokuFlg = trkFlg.torokuUpdate Or torokuFlg = trkFlg.torokuAuto Then
                         ' A row marked 9 is refused here for both torokuUpdate and torokuAuto, so
                         ' Toroku never changes a deleted weight tax row and returns False for it.
-                        If rst.Fields(nKS_SB).Value = 9 Then
+                        If rst.Fields(nKS_SB).Value = KS_SB_DEL Then
                             Toroku = False
                         Else
                             ' Key columns are left as they are, since they matched the query. Only
@@ -231,7 +231,7 @@ Partial Public Class mstAccessCommon
                 Else
                     ' Soft delete: the row stays and KS_SB 9 marks it deleted. A row already
                     ' marked 9 is marked again, gets a new date and still returns True.
-                    rst.Fields(nKS_SB).Value = CByte(9)
+                    rst.Fields(nKS_SB).Value = KS_SB_DEL
                     rst.Fields(nKS_YMD).Value = mKS_YMD
                     rst.Update()
                 End If
@@ -293,7 +293,7 @@ Partial Public Class mstAccessCommon
                     mYOTO_CD = CByte(rst.Fields(nYOTO_CD).Value)
                     mKS_SB = CByte(rst.Fields(nKS_SB).Value)
 
-                    If mKS_SB = 9 Then Sansho = sanshoError.errorDelData
+                    If mKS_SB = KS_SB_DEL Then Sansho = sanshoError.errorDelData
 
                 End If
                 rst.Close()
@@ -397,7 +397,7 @@ Partial Public Class mstAccessCommon
                         ' Only torokuAuto refuses a row already marked 9. torokuUpdate overwrites
                         ' it, and because KS_SB is written from mKS_SB, an update with mKS_SB = 0
                         ' brings a deleted row back.
-                        If CBool(torokuFlg = trkFlg.torokuAuto And rst.Fields(nKS_SB).Value = 9) Then
+                        If CBool(torokuFlg = trkFlg.torokuAuto And rst.Fields(nKS_SB).Value = KS_SB_DEL) Then
                             Toroku = False
                         Else
                             rst.Fields(nKINGAKU).Value = mKINGAKU
@@ -449,7 +449,7 @@ Partial Public Class mstAccessCommon
                 If rst.EOF = True Then
                     Sakujo = False
                 Else
-                    rst.Fields(nKS_SB).Value = CByte(9)
+                    rst.Fields(nKS_SB).Value = KS_SB_DEL
                     rst.Fields(nKS_YMD).Value = mKS_YMD
                     rst.Update()
                 End If
@@ -503,7 +503,7 @@ Partial Public Class mstAccessCommon
                     mJJ_CD = CByte(rst.Fields(nJJ_CD).Value)
                     mKS_SB = CByte(rst.Fields(nKS_SB).Value)
 
-                    If mKS_SB = 9 Then Sansho = sanshoError.errorDelData
+                    If mKS_SB = KS_SB_DEL Then Sansho = sanshoError.errorDelData
                 End If
                 rst.Close()
                 rst = Nothing

@@ -232,7 +232,7 @@ Partial Public Class mstAccessCommon
 						mKS_SB = CByte(.Fields(nKS_SB).Value)
 						' KS_SB = 9 returns errorDelData, but every field above has already been
 						' loaded. Callers must check the result, not just the fields.
-						If mKS_SB = 9 Then
+						If mKS_SB = KS_SB_DEL Then
 							r = sanshoError.errorDelData
 						End If
 					End If

@@ -115,7 +115,7 @@ Partial Public Class mstAccessCommon
 						' Auto mode leaves a row already marked deleted (KS_SB 9) untouched and
 						' returns False. An explicit Update overwrites KS_SB with mKS_SB and so
 						' can bring such a row back.
-						If (torokuFlg = mstAccessCommon.trkFlg.torokuAuto) And (OrSet.Fields(nKS_SB).Value = 9) Then
+						If (torokuFlg = mstAccessCommon.trkFlg.torokuAuto) And (OrSet.Fields(nKS_SB).Value = KS_SB_DEL) Then
 							Toroku = False
 						Else
 							' The key column is not rewritten on update; the row is found by
@@ -178,7 +178,7 @@ Partial Public Class mstAccessCommon
 				Else
 					' Logical delete: the row stays in the table with KS_SB set to 9 and the
 					' update date refreshed. A missing code returns False.
-					OrSet.Fields(nKS_SB).Value = CByte(9)
+					OrSet.Fields(nKS_SB).Value = KS_SB_DEL
 					OrSet.Fields(nKS_YMD).Value = mKS_YMD
 					OrSet.Update()
 				End If
@@ -238,7 +238,7 @@ Partial Public Class mstAccessCommon
 					mFURIKOMI_COMMS2 = OrSet.Fields(nFURIKOMI_COMMS2).Value
 					mAGENCY_COMMS = OrSet.Fields(nAGENCY_COMMS).Value
 					mKS_SB = OrSet.Fields(nKS_SB).Value
-					If mKS_SB = 9 Then
+					If mKS_SB = KS_SB_DEL Then
 						Sansho = sanshoError.errorDelData
 					End If
 				End If
@@ -384,7 +384,7 @@ Partial Public Class mstAccessCommon
 				If OrSet.EOF Then
 					Sakujo = False
 				Else
-					OrSet.Fields(nKS_SB).Value = CByte(9)
+					OrSet.Fields(nKS_SB).Value = KS_SB_DEL
 					OrSet.Fields(nKS_YMD).Value = mKS_YMD
 					OrSet.Update()
 				End If
@@ -436,7 +436,7 @@ Partial Public Class mstAccessCommon
 					mYOTO_CD = OrSet.Fields(nYOTO_CD).Value
 					mJJ_CD = OrSet.Fields(nJJ_CD).Value
 					mKS_SB = OrSet.Fields(nKS_SB).Value
-					If mKS_SB = 9 Then
+					If mKS_SB = KS_SB_DEL Then
 						Sansho = sanshoError.errorDelData
 					End If
 				End If
@@ -499,7 +499,7 @@ Partial Public Class mstAccessCommon
 				' Deleted rows (KS_SB 9) are left out and rows come in code order, so array index
 				' order follows SHAKEN_KBN.
 				Dim strSql As String = "Select * From MSTSHAKEN Where KS_SB<>" & _
-								CStr(9) & " Order By SHAKEN_KBN"
+								CStr(KS_SB_DEL) & " Order By SHAKEN_KBN"
 				Dim OrSet As ADODB.Recordset
 				OrSet = New ADODB.Recordset
 				OrSet.Open(strSql, Db_Access.Cn, ADODB.CursorTypeEnum.adOpenDynamic, ADODB.LockTypeEnum.adLockOptimistic)

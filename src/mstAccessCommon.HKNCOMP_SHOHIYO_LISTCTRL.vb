@@ -203,7 +203,7 @@ Partial Public Class mstAccessCommon
                             ' Auto mode will not overwrite a deleted row. An explicit update does
                             ' overwrite it and can bring it back, because KS_SB is taken from
                             ' mKS_SB.
-                            If torokuFlg = trkFlg.torokuAuto And rs.Fields(nKS_SB).Value = CByte(9) Then
+                            If torokuFlg = trkFlg.torokuAuto And rs.Fields(nKS_SB).Value = KS_SB_DEL Then
                                 Toroku = False
                             Else
                                 rs.Fields(nSHOHIYO_CD).Value = mSHOHIYO_CD
@@ -261,7 +261,7 @@ Partial Public Class mstAccessCommon
                     Else
                         ' Marks the row as deleted and stamps the date rather than removing it. A
                         ' missing code returns False.
-                        rs.Fields(nKS_SB).Value = CByte(9)
+                        rs.Fields(nKS_SB).Value = KS_SB_DEL
                         rs.Fields(nKS_YMD).Value = mKS_YMD
                         rs.Update()
                     End If
@@ -319,7 +319,7 @@ Partial Public Class mstAccessCommon
                         mKS_SB = CType(rs.Fields(nKS_SB).Value, Byte)
                         ' The fields of a deleted row are still copied into the members. The
                         ' caller tells it apart only by the errorDelData result.
-                        If mKS_SB = 9 Then
+                        If mKS_SB = KS_SB_DEL Then
                             Sansho = sanshoError.errorDelData
                         End If
                     End If
@@ -418,7 +418,7 @@ Partial Public Class mstAccessCommon
                         If torokuFlg = trkFlg.torokuUpdate Or torokuFlg = trkFlg.torokuAuto Then
                             ' Unlike the fee item, a deleted header is never overwritten, whatever
                             ' the flag.
-                            If rs.Fields(nKS_SB).Value = CByte(9) Then
+                            If rs.Fields(nKS_SB).Value = KS_SB_DEL Then
                                 Toroku = False
                             Else
                                 ' LIST_NO is the key and is not rewritten on update.
@@ -512,7 +512,7 @@ Partial Public Class mstAccessCommon
                     If rs.EOF Then
                         Sakujo = False
                     Else
-                        rs.Fields(nKS_SB).Value = CByte(9)
+                        rs.Fields(nKS_SB).Value = KS_SB_DEL
                         rs.Fields(nKS_YMD).Value = mKS_YMD
                         rs.Update()
                     End If

@@ -53,7 +53,7 @@ Partial Public Class mstAccessCommon
                         mKS_SB = Rs_JUSHO.Fields(nKS_SB).Value
                         ' KS_SB = 9 marks a soft-deleted row. Its fields are still copied into the
                         ' members, but the result is errorDelData instead of errorNothing.
-                        If mKS_SB = 9 Then
+                        If mKS_SB = KS_SB_DEL Then
                             Sansho2 = sanshoError.errorDelData
                         End If
                     End If
@@ -158,7 +158,7 @@ Partial Public Class mstAccessCommon
                         '----------------------------------------------
                         '   該当キーの削除データでないか判定
                         '----------------------------------------------
-                        If Rs_MEI.Fields(nKS_SB).Value = CByte(9) Then
+                        If Rs_MEI.Fields(nKS_SB).Value = KS_SB_DEL Then
                             ' A row already marked 9 is never rewritten here, so a soft-deleted
                             ' key cannot be revived or reused through Toroku.
                             Toroku = False
@@ -228,7 +228,7 @@ Partial Public Class mstAccessCommon
                     '履歴　完全削除
                     Rs_MEI.Delete(AffectEnum.adAffectCurrent)
                 Else
-                    Rs_MEI.Fields(nKS_SB).Value = CByte(9)
+                    Rs_MEI.Fields(nKS_SB).Value = KS_SB_DEL
                     Rs_MEI.Fields(nKS_YMD).Value = mKS_YMD
                     Rs_MEI.Update()
                 End If
@@ -264,7 +264,7 @@ Partial Public Class mstAccessCommon
                     SQL = "Select * From MSTMEISHO" & " Where " & _
                                 "MEISHO_KBN=" & mMEISHO_KBN & " And " & _
                                 " MEISHO_CD=" & mMEISHO_CD & " And" & _
-                                " KS_SB<>" & CByte(9)
+                                " KS_SB<>" & KS_SB_DEL
                     Rs_MEI = New Recordset
                     Rs_MEI.Open(SQL, Cn, CursorTypeEnum.adOpenDynamic, LockTypeEnum.adLockOptimistic)
 
@@ -340,7 +340,7 @@ Partial Public Class mstAccessCommon
                 End If
                 '該当データの取得
                 SQL = "Select * From MSTMEISHO Where MEISHO_KBN=" & mkbn & _
-                    " And KS_SB<>" & CByte(9) & _
+                    " And KS_SB<>" & KS_SB_DEL & _
                     " Order By MEISHO_CD"
                 Rs_MEI = New Recordset
                 Rs_MEI.Open(SQL, Cn, CursorTypeEnum.adOpenDynamic, LockTypeEnum.adLockOptimistic)
@@ -542,7 +542,7 @@ Partial Public Class mstAccessCommon
                         '----------------------------------------------
                         '   該当キーの削除データでないか判定
                         '----------------------------------------------
-                        If Rs_BUH.Fields(nKS_SB).Value = CByte(9) Then
+                        If Rs_BUH.Fields(nKS_SB).Value = KS_SB_DEL Then
                             ' A part marked 9 is never updated, so its code stays blocked until
                             ' the row is changed outside this class.
                             Toroku = False
@@ -604,7 +604,7 @@ Partial Public Class mstAccessCommon
                     ' True.
                     Sakujo = False
                 Else
-                    Rs_BUH.Fields(nKS_SB).Value = CByte(9)
+                    Rs_BUH.Fields(nKS_SB).Value = KS_SB_DEL
                     Rs_BUH.Fields(nKS_YMD).Value = mKS_YMD
                     Rs_BUH.Update()
                 End If
@@ -655,7 +655,7 @@ Partial Public Class mstAccessCommon
 
                         ' Unlike the name lookup, deleted parts are read with all their fields,
                         ' and the caller gets errorDelData to tell them apart.
-                        If mKS_SB = 9 Then
+                        If mKS_SB = KS_SB_DEL Then
                             Sansho = sanshoError.errorDelData
                         End If
                     End If

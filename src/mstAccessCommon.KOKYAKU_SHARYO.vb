@@ -97,7 +97,7 @@ Partial Public Class mstAccessCommon
 
                     ' Retirement is checked before the lock, so a retired row returns 3 whether or
                     ' not it is locked.
-                    If mKS_SB = 9 Then
+                    If mKS_SB = KS_SB_DEL Then
                         Rs.Close()
                         Rs = Nothing
                         If Conn Then
@@ -137,7 +137,7 @@ Partial Public Class mstAccessCommon
                     ' place when it runs. Because KS_SB is 9, a second HAITASansho for the same
                     ' code hits the retired check first and returns 3, not 2.
                     mMNT_FLG = 1
-                    mKS_SB = 9
+                    mKS_SB = KS_SB_DEL
 
                     Toroku(trkFlg.torokuInsert)
 

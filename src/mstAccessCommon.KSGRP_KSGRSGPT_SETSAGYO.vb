@@ -106,7 +106,7 @@ Partial Public Class mstAccessCommon
 
                     ' The members are filled even when the row is marked deleted. On errorDelData
                     ' the caller still has the stored values.
-                    If mKS_SB = 9 Then
+                    If mKS_SB = KS_SB_DEL Then
                         Sansho = sanshoError.errorDelData
                     End If
                 End If
@@ -174,7 +174,7 @@ Partial Public Class mstAccessCommon
                     mBIKO = rs.Fields(nBIKO).Value
                     mKS_SB = rs.Fields(nKS_SB).Value
 
-                    If mKS_SB = 9 Then
+                    If mKS_SB = KS_SB_DEL Then
                         Get_KSGroupCd = sanshoError.errorDelData
                     End If
                 End If
@@ -289,7 +289,7 @@ Partial Public Class mstAccessCommon
 
                         ' A row marked deleted is never overwritten here, even in torokuAuto mode.
                         ' The caller gets False with the record unchanged.
-                        If rs.Fields(nKS_SB).Value = 9 Then
+                        If rs.Fields(nKS_SB).Value = KS_SB_DEL Then
                             Toroku = False
                         Else
                             ' Key columns are not rewritten, because the row was found by those
@@ -357,7 +357,7 @@ Partial Public Class mstAccessCommon
                     ' Sansho returns errorDelData, and Toroku refuses both update (deleted row)
                     ' and insert (key exists), so this key cannot be registered again through
                     ' Toroku.
-                    rs.Fields(nKS_SB).Value = CByte(9)
+                    rs.Fields(nKS_SB).Value = KS_SB_DEL
                     rs.Fields(nKS_YMD).Value = mKS_YMD
                     rs.Update()
                 End If
@@ -418,7 +418,7 @@ Partial Public Class mstAccessCommon
                     mKINGAKU = rs.Fields(nKINGAKU).Value
                     mKS_SB = rs.Fields(nKS_SB).Value
 
-                    If mKS_SB = 9 Then
+                    If mKS_SB = KS_SB_DEL Then
                         Sansho = sanshoError.errorDelData
                     End If
                 End If
@@ -527,7 +527,7 @@ Partial Public Class mstAccessCommon
                     mKINGAKU = rs.Fields(nKINGAKU).Value
                     mKS_SB = rs.Fields(nKS_SB).Value
 
-                    If mKS_SB = 9 Then
+                    If mKS_SB = KS_SB_DEL Then
                         Sansho_NoEda = sanshoFlexError.errorDelData
                     End If
                 End If
@@ -628,7 +628,7 @@ Partial Public Class mstAccessCommon
                     End If
                 Else
                     If torokuFlg = trkFlg.torokuUpdate Or torokuFlg = trkFlg.torokuAuto Then
-                        If rs.Fields(nKS_SB).Value = 9 Then
+                        If rs.Fields(nKS_SB).Value = KS_SB_DEL Then
                             Toroku = False
                         Else
                             rs.Fields(nSETSAGYO_NM).Value = mSETSAGYO_NM

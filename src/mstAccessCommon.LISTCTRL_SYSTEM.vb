@@ -79,7 +79,7 @@ Partial Public Class mstAccessCommon
                     Me.mKS_SB = Rs.Fields(Me.nKS_SB).Value
 
                     'データ削除で戻る
-                    If Me.mKS_SB = 9 Then
+                    If Me.mKS_SB = KS_SB_DEL Then
                         Sansho = sanshoError.errorDelData
                     End If
                 End If
@@ -353,7 +353,7 @@ Partial Public Class mstAccessCommon
                         ' In Auto mode, a record already marked deleted (KS_SB = 9) is left
                         ' untouched and False is returned. Update mode has no such check and
                         ' overwrites it.
-                        If (torokuFlg = trkFlg.torokuAuto) And (Ds.Fields(Me.nKS_SB).Value = CByte(9)) Then
+                        If (torokuFlg = trkFlg.torokuAuto) And (Ds.Fields(Me.nKS_SB).Value = KS_SB_DEL) Then
                             Toroku = False
                         Else
                             ' KEY_CD is rewritten with the same value it was selected by, so the
@@ -466,7 +466,7 @@ Partial Public Class mstAccessCommon
                     Sakujo = False
                 Else
                     ' 9 is the same deleted marker that Toroku and Sansho test for.
-                    Ds.Fields(Me.nKS_SB).Value = CByte(9)
+                    Ds.Fields(Me.nKS_SB).Value = KS_SB_DEL
                     ' The date written here is the object's creation date, not the moment of
                     ' deletion.
                     Ds.Fields(Me.nKS_YMD).Value = Me.mKS_YMD

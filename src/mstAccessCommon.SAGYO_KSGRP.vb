@@ -113,7 +113,7 @@ Partial Public Class mstAccessCommon
                         ' A KS_SB of 9 marks a header as deleted. It can't be updated here, even
                         ' with torokuAuto, so the result is False and the stored row is left as it
                         ' is. Sakujo is what sets this 9.
-                        If rs.Fields(nKS_SB).Value = 9 Then
+                        If rs.Fields(nKS_SB).Value = KS_SB_DEL Then
                             Toroku = False
                         Else
 
@@ -247,7 +247,7 @@ Partial Public Class mstAccessCommon
                     Sakujo = False
                 Else
                     'あれば無視。削除フラグを立てる。
-                    rs.Fields(nKS_SB).Value = CByte(9)
+                    rs.Fields(nKS_SB).Value = KS_SB_DEL
                     rs.Fields(nKS_YMD).Value = mKS_YMD
                     rs.Update()
                 End If
@@ -326,7 +326,7 @@ Partial Public Class mstAccessCommon
 
                     ' A deleted header is still loaded in full, items included. Only the return
                     ' value tells the caller that it carries the delete flag.
-                    If mKS_SB = 9 Then
+                    If mKS_SB = KS_SB_DEL Then
 
                         Sansho = sanshoError.errorDelData
                     End If
@@ -499,7 +499,7 @@ Partial Public Class mstAccessCommon
                     mUNIT = rs.Fields(nUNIT).Value
                     mKS_SB = rs.Fields(nKS_SB).Value
 
-                    If mKS_SB = 9 Then
+                    If mKS_SB = KS_SB_DEL Then
 
                         Sansho_NoEda = sanshoFlexError.errorDelData
                     End If
@@ -714,7 +714,7 @@ Partial Public Class mstAccessCommon
 
                         ' A deleted group (KS_SB 9) is not revived by an update, and the call
                         ' returns False.
-                        If rs.Fields(nKS_SB).Value = 9 Then
+                        If rs.Fields(nKS_SB).Value = KS_SB_DEL Then
                             Toroku = False
                         Else
                             rs.Fields(nMAKER_CD).Value = mMAKER_CD

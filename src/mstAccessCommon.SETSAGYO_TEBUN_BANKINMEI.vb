@@ -36,7 +36,7 @@ Partial Public Class mstAccessCommon
                 Else
                     ' Logical delete: the row stays in the table with KS_SB = 9 and only the stamp
                     ' changes; lookups report such rows as errorDelData.
-                    Rs.Fields(nKS_SB).Value = CByte(9)
+                    Rs.Fields(nKS_SB).Value = KS_SB_DEL
                     ' mKS_YMD is not assigned anywhere in this class part, so whatever it holds
                     ' when Sakujo is called is written as the stamp.
                     Rs.Fields(nKS_YMD).Value = mKS_YMD
@@ -138,7 +138,7 @@ Partial Public Class mstAccessCommon
                     mKS_SB = Rs.Fields(nKS_SB).Value
                     ' A deleted header still fills the fields and loads its items; the caller
                     ' tells it apart only by errorDelData.
-                    If mKS_SB = 9 Then
+                    If mKS_SB = KS_SB_DEL Then
                         Sansho = sanshoError.errorDelData
                     End If
                     ' The count is read first so the array can be sized before the item rows are
@@ -255,7 +255,7 @@ Partial Public Class mstAccessCommon
                         ' A row already marked deleted (KS_SB = 9) is never overwritten, so a
                         ' deleted TEBUN_CD cannot be reused through Toroku in any mode, torokuAuto
                         ' included; this returns False instead.
-                        If Rs.Fields(nKS_SB).Value = CByte(9) Then
+                        If Rs.Fields(nKS_SB).Value = KS_SB_DEL Then
                             Toroku = False
                         Else
                             ' The key TEBUN_CD is not rewritten on update; every other column is
@@ -305,7 +305,7 @@ Partial Public Class mstAccessCommon
                 Else
                     ' Logical delete only: the row stays, and later lookups through Sansho report
                     ' errorDelData while mstTEBUN_All skips it.
-                    Rs.Fields(nKS_SB).Value = CByte(9)
+                    Rs.Fields(nKS_SB).Value = KS_SB_DEL
                     Rs.Fields(nKS_YMD).Value = mKS_YMD
                     Rs.Update()
                 End If
@@ -353,7 +353,7 @@ Partial Public Class mstAccessCommon
                     mKS_SB = Rs.Fields(nKS_SB).Value
                     ' All fields are still filled for a deleted row, so the caller must check for
                     ' errorDelData before using them.
-                    If mKS_SB = 9 Then
+                    If mKS_SB = KS_SB_DEL Then
                         Sansho = sanshoError.errorDelData
                     End If
                 End If
@@ -416,7 +416,7 @@ Partial Public Class mstAccessCommon
                 End If
                 ' Only entries not marked deleted are loaded, in TEBUN_CD order, so an index here
                 ' is not a code.
-                Dim SqlMsg As String = "Select * From MSTTEBUN" & " Where KS_SB<>" & 9 & " Order By TEBUN_CD"
+                Dim SqlMsg As String = "Select * From MSTTEBUN" & " Where KS_SB<>" & KS_SB_DEL & " Order By TEBUN_CD"
 
                 Dim Rs As New ADODB.Recordset
                 Rs.Open(SqlMsg, Db_Access.Cn, 1, 2)
@@ -552,7 +552,7 @@ Partial Public Class mstAccessCommon
                     If torokuFlg = trkFlg.torokuUpdate Or torokuFlg = trkFlg.torokuAuto Then
                         ' A deleted entry (KS_SB = 9) stays blocked, so its BANKINMEI_CD cannot be
                         ' revived or reused through Toroku in any mode.
-                        If Rs.Fields(nKS_SB).Value = CByte(9) Then
+                        If Rs.Fields(nKS_SB).Value = KS_SB_DEL Then
                             Toroku = False
                         Else
                             ' BANKINMEI_CD is the lookup key and is not rewritten; every other
@@ -602,7 +602,7 @@ Partial Public Class mstAccessCommon
                 Else
                     ' Logical delete: the row stays with KS_SB = 9, and Toroku then refuses to
                     ' update it.
-                    Rs.Fields(nKS_SB).Value = CByte(9)
+                    Rs.Fields(nKS_SB).Value = KS_SB_DEL
                     Rs.Fields(nKS_YMD).Value = mKS_YMD
                     Rs.Update()
                 End If

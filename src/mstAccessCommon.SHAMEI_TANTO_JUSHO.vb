@@ -40,7 +40,7 @@ Partial Public Class mstAccessCommon
                     End If
                 End If
                 sql = "Select * From MSTSHAMEI Where MAKER_CD=" & mMAKER_CD & " And  SHAMEI_CD=" & mSHAMEI_CD
-                sql = sql & " And KS_SB<>" & 9
+                sql = sql & " And KS_SB<>" & KS_SB_DEL
                 rs = New ADODB.Recordset
                 rs.Open(sql, Db_Access.Cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
                 ' On errorNoData the name and KS_SB fields keep whatever values they held before
@@ -111,7 +111,7 @@ Partial Public Class mstAccessCommon
                 ' Only the given maker's rows not marked 9 are loaded, sorted by SHAMEI_NM, so
                 ' array index order is display order for a selection list. The list is a snapshot
                 ' taken here and is not refreshed later.
-                sql = "Select * From MSTSHAMEI Where MAKER_CD=" & mcd & " And KS_SB<>" & 9 & " Order By SHAMEI_NM;"
+                sql = "Select * From MSTSHAMEI Where MAKER_CD=" & mcd & " And KS_SB<>" & KS_SB_DEL & " Order By SHAMEI_NM;"
                 rs = New ADODB.Recordset
                 rs.Open(sql, Db_Access.Cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
                 If Not rs.EOF Then
@@ -308,7 +308,7 @@ Partial Public Class mstAccessCommon
                     End If
                 Else
                     If torokuFlg = trkFlg.torokuUpdate Or torokuFlg = trkFlg.torokuAuto Then
-                        If rs.Fields(nKS_SB).Value = 9 Then
+                        If rs.Fields(nKS_SB).Value = KS_SB_DEL Then
                             Toroku = False
                         Else
                             '更新処理
@@ -368,7 +368,7 @@ Partial Public Class mstAccessCommon
                 If rs.EOF Then
                     Sakujo = False
                 Else
-                    rs.Fields(nKS_SB).Value = CByte(9)         '削除
+                    rs.Fields(nKS_SB).Value = KS_SB_DEL         '削除
                     rs.Fields(nKS_YMD).Value = mKS_YMD
                     rs.Update()
                 End If
@@ -416,7 +416,7 @@ Partial Public Class mstAccessCommon
                         OwnCn = True
                     End If
                 End If
-                sql = "Select * From MSTTANTO Where TANTO_CD=" & mTANTO_CD & " And KS_SB<>" & 9
+                sql = "Select * From MSTTANTO Where TANTO_CD=" & mTANTO_CD & " And KS_SB<>" & KS_SB_DEL
                 rs = New ADODB.Recordset
                 rs.Open(sql, Db_Access.Cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
                 If rs.EOF Then
@@ -482,7 +482,7 @@ Partial Public Class mstAccessCommon
                 sql = "Select * From MSTTANTO Where KS_SB<>"
                 ' All staff rows not marked 9 are loaded in TANTO_CD order, so index order follows
                 ' the code.
-                sql = sql & 9 & " Order By TANTO_CD"
+                sql = sql & KS_SB_DEL & " Order By TANTO_CD"
                 rs = New ADODB.Recordset
                 rs.Open(sql, Db_Access.Cn, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockPessimistic)
                 If Not rs.EOF Then
@@ -680,7 +680,7 @@ Partial Public Class mstAccessCommon
                         ' Only Auto refuses a row marked 9; an explicit Update rewrites it.
                         ' Because KS_SB is copied from mKS_SB, an Update with mKS_SB other than 9
                         ' brings a deleted address back into use.
-                        If torokuFlg = trkFlg.torokuAuto And rs.Fields(nKS_SB).Value = 9 Then
+                        If torokuFlg = trkFlg.torokuAuto And rs.Fields(nKS_SB).Value = KS_SB_DEL Then
                             Toroku = False
                         Else
                             '更新処理
@@ -741,7 +741,7 @@ Partial Public Class mstAccessCommon
                 If rs.EOF Then
                     Sakujo = False
                 Else
-                    rs.Fields(nKS_SB).Value = CByte(9)         '削除
+                    rs.Fields(nKS_SB).Value = KS_SB_DEL         '削除
                     rs.Fields(nKS_YMD).Value = mKS_YMD
                     rs.Update()
                 End If
@@ -803,7 +803,7 @@ Partial Public Class mstAccessCommon
                     mJUSHO_NM1 = rs.Fields(nJUSHO_NM1).Value
                     mJUSHO_NM2 = rs.Fields(nJUSHO_NM2).Value
                     mKS_SB = rs.Fields(nKS_SB).Value
-                    If mKS_SB = 9 Then Sansho = sanshoError.errorDelData
+                    If mKS_SB = KS_SB_DEL Then Sansho = sanshoError.errorDelData
                 End If
                 rs.Close()
                 rs = Nothing

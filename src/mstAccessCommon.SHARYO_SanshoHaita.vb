@@ -133,7 +133,7 @@ Partial Public Class mstAccessCommon
 					
 					' KS_SB 9 marks the record deleted. The fields are still filled, so the caller
 					' can show the data.
-					If mKS_SB = 9 Then
+					If mKS_SB = KS_SB_DEL Then
 						Sansho = 3
 					End If
 				End If
@@ -273,7 +273,7 @@ Partial Public Class mstAccessCommon
 					' This check comes before the MNT_FLG test, so a record marked deleted is
 					' never flagged as being edited. A held one, such as the placeholder another
 					' user's call added, goes on to that test and gets 2.
-					If mKS_SB = 9 And mMNT_FLG <> 1 Then
+					If mKS_SB = KS_SB_DEL And mMNT_FLG <> 1 Then
 						HAITASansho = 99
 						RecodeSelect.Close()
 						RecodeSelect = Nothing
@@ -317,7 +317,7 @@ Partial Public Class mstAccessCommon
 					' here. The fields are set first because Toroku is called next with the insert
 					' flag.
 					mMNT_FLG = 1
-					mKS_SB = 9
+					mKS_SB = KS_SB_DEL
 					
 					Call Toroku(trkFlg.torokuInsert)
 					HAITASansho = 0

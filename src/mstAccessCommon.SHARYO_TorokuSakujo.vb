@@ -342,7 +342,7 @@ Partial Public Class mstAccessCommon
                 Else
                     ' Every other column keeps its stored value, so fields other than mSHARYO_CD
                     ' and mKS_YMD have no effect on this call.
-                    rs.Fields(nKS_SB).Value = CByte(9)
+                    rs.Fields(nKS_SB).Value = KS_SB_DEL
                     rs.Fields(nKS_YMD).Value = Me.mKS_YMD
                     rs.Update()
                 End If

@@ -157,7 +157,7 @@ Partial Public Class mstAccessCommon
                     '指定キーあり
                     If torokuFlg = mstAccessCommon.trkFlg.torokuUpdate Or torokuFlg = mstAccessCommon.trkFlg.torokuAuto Then
                         'アップデート
-                        If rsIn.Fields(nKS_SB).Value = 9 Then
+                        If rsIn.Fields(nKS_SB).Value = KS_SB_DEL Then
                             '削除済
                             Toroku = False
                         Else
@@ -328,7 +328,7 @@ Partial Public Class mstAccessCommon
                     Me.mKS_SB = rsIn.Fields(nKS_SB).Value
                     ' A deleted record is still loaded into the fields. Only the result code tells
                     ' the caller that it is flagged 9.
-                    If Me.mKS_SB = 9 Then Sansho = sanshoError.errorDelData
+                    If Me.mKS_SB = KS_SB_DEL Then Sansho = sanshoError.errorDelData
 
                 End If
 
@@ -370,7 +370,7 @@ Partial Public Class mstAccessCommon
 
                 ' Counts the active variants of one KATA_NO/RUI_NO pair. The branch number is left
                 ' out of the filter, and rows with KS_SB 9 (deleted) are skipped.
-                strSQL = "Select SHIRUI_EDA_NO From MSTSHIRUI Where KATA_NO=" & CStr(Me.mKATA_NO) & " And  RUI_NO=" & CStr(Me.mRUI_NO) & " And KS_SB<>" & CStr(CByte(9))
+                strSQL = "Select SHIRUI_EDA_NO From MSTSHIRUI Where KATA_NO=" & CStr(Me.mKATA_NO) & " And  RUI_NO=" & CStr(Me.mRUI_NO) & " And KS_SB<>" & CStr(KS_SB_DEL)
 
                 rsIn = New Recordset
                 rsIn.Open(strSQL, Db_Access.Cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
@@ -473,7 +473,7 @@ Partial Public Class mstAccessCommon
                     '指定キーあり
                     If torokuFlg = mstAccessCommon.trkFlg.torokuUpdate Or torokuFlg = mstAccessCommon.trkFlg.torokuAuto Then
                         'アップデート
-                        If rsIn.Fields(nKS_SB).Value = 9 Then
+                        If rsIn.Fields(nKS_SB).Value = KS_SB_DEL Then
                             '削除済
                             Toroku = False
                         Else
