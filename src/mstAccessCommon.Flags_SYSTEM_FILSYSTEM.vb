@@ -42,7 +42,7 @@ Partial Public Class mstAccessCommon
 
 			'一件参照
 
-			Dim strRecord As ADODB.Recordset
+			Dim Rs As ADODB.Recordset
 			Try
 				Dim strSQL As String
 
@@ -70,9 +70,9 @@ Partial Public Class mstAccessCommon
 
 				' The key is a Byte, so the SQL text only ever carries digits 0 to 255.
 				strSQL = "Select * From MSTSYSTEM Where KEY_CD=" & mKEY_CD.ToString
-				strRecord = New ADODB.Recordset
-				strRecord.Open(strSQL, Db_Access.Cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
-				With strRecord
+				Rs = New ADODB.Recordset
+				Rs.Open(strSQL, Db_Access.Cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
+				With Rs
 					If .EOF Then
 						r = sanshoError.errorNoData
 					Else
@@ -238,14 +238,14 @@ Partial Public Class mstAccessCommon
 					End If
 
 				End With
-				strRecord.Close()
-				strRecord = Nothing
+				Rs.Close()
+				Rs = Nothing
 
 			Catch ex As Exception
 				' A dialog is shown before returning, so callers should not show a second one for
 				' errorOther.
 				Call dialogCommon.errorCatchDialog(ex, "")
-				Call Db_Access.Rs_Close(strRecord)
+				Call Db_Access.Rs_Close(Rs)
 				r = sanshoError.errorOther
 
 			Finally
@@ -304,7 +304,7 @@ Partial Public Class mstAccessCommon
 		Public Function Toroku(torokuFlg As trkFlg) As Boolean
 			Dim flgDbConnect As Boolean = False
 			Dim r As Boolean
-			Dim strRecord As ADODB.Recordset
+			Dim Rs As ADODB.Recordset
 			Try
 				Dim strSQL As String
 
@@ -322,9 +322,9 @@ Partial Public Class mstAccessCommon
 				' This recordset is separate from the one Sansho opens. Nothing here holds the row
 				' between reading a counter and writing it back.
 				strSQL = "Select * From FILSYSTEM Where KEY_CD=" & mKEY_CD.ToString
-				strRecord = New ADODB.Recordset
-				strRecord.Open(strSQL, Db_Access.Cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
-				With strRecord
+				Rs = New ADODB.Recordset
+				Rs.Open(strSQL, Db_Access.Cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
+				With Rs
 					If .EOF Then
 						' A missing row is created only for torokuInsert or torokuAuto.
 						If torokuFlg = trkFlg.torokuInsert Or torokuFlg = trkFlg.torokuAuto Then
@@ -371,12 +371,12 @@ Partial Public Class mstAccessCommon
 					End If
 
 				End With
-				strRecord.Close()
-				strRecord = Nothing
+				Rs.Close()
+				Rs = Nothing
 
 			Catch ex As Exception
 				Call dialogCommon.errorCatchDialog(ex, "")
-				Call Db_Access.Rs_Close(strRecord)
+				Call Db_Access.Rs_Close(Rs)
 				r = False
 			Finally
 				If flgDbConnect = True Then
@@ -395,7 +395,7 @@ Partial Public Class mstAccessCommon
 			'一件参照
 			Dim flgDbConnect As Boolean = False
 			Dim r As sanshoError
-			Dim strRecord As ADODB.Recordset
+			Dim Rs As ADODB.Recordset
 			Try
 				Dim strSQL As String
 
@@ -417,9 +417,9 @@ Partial Public Class mstAccessCommon
 				End If
 
 				strSQL = "Select * From FILSYSTEM Where KEY_CD=" & mKEY_CD.ToString
-				strRecord = New ADODB.Recordset
-				strRecord.Open(strSQL, Db_Access.Cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
-				With strRecord
+				Rs = New ADODB.Recordset
+				Rs.Open(strSQL, Db_Access.Cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
+				With Rs
 					If .EOF Then
 						r = sanshoError.errorNoData
 					Else
@@ -440,12 +440,12 @@ Partial Public Class mstAccessCommon
 					End If
 
 				End With
-				strRecord.Close()
-				strRecord = Nothing
+				Rs.Close()
+				Rs = Nothing
 
 			Catch ex As Exception
 				Call dialogCommon.errorCatchDialog(ex, "")
-				Call Db_Access.Rs_Close(strRecord)
+				Call Db_Access.Rs_Close(Rs)
 				r = sanshoError.errorOther
 			Finally
 				If flgDbConnect = True Then

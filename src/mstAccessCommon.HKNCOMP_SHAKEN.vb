@@ -68,13 +68,13 @@ Partial Public Class mstAccessCommon
 		''' mode fits whether the row exists and the write succeeds.
 		''' </summary>
 		Public Function Toroku(ByVal torokuFlg As mstAccessCommon.trkFlg) As Boolean
-			Dim Cn As Boolean = False
+			Dim OwnCn As Boolean = False
 			Dim OrSet As ADODB.Recordset
 			Dim strSql As String
 			'追加・変更を選択
 			Try
 				Toroku = True
-				' A connection is opened only when none exists, and Cn records that this call
+				' A connection is opened only when none exists, and OwnCn records that this call
 				' opened it. Finally then closes only its own connection and leaves a caller's
 				' shared one open.
 				If Db_Access.Cn Is Nothing Then
@@ -82,7 +82,7 @@ Partial Public Class mstAccessCommon
 						Toroku = False
 						Exit Function
 					End If
-					Cn = True
+					OwnCn = True
 				End If
 				strSql = "Select * From MSTHKNCOMP Where HKNCOMP_CD=" & mHKNCOMP_CD.ToString
 				OrSet = New ADODB.Recordset
@@ -146,7 +146,7 @@ Partial Public Class mstAccessCommon
 				Toroku = False
 			Finally
 				' Closes only a connection this call opened, on success and on error alike.
-				If Cn Then
+				If OwnCn Then
 					Db_Access.Dbo_Close()
 				End If
 			End Try
@@ -157,7 +157,7 @@ Partial Public Class mstAccessCommon
 		''' on error.
 		''' </summary>
 		Public Function Sakujo() As Boolean
-			Dim Cn As Boolean = False
+			Dim OwnCn As Boolean = False
 			Dim OrSet As ADODB.Recordset
 			Dim strSql As String
 			Try
@@ -167,7 +167,7 @@ Partial Public Class mstAccessCommon
 						Sakujo = False
 						Exit Function
 					End If
-					Cn = True
+					OwnCn = True
 				End If
 				strSql = "Select * From MSTHKNCOMP Where HKNCOMP_CD=" & mHKNCOMP_CD.ToString
 				OrSet = New ADODB.Recordset
@@ -189,7 +189,7 @@ Partial Public Class mstAccessCommon
 				Call dialogCommon.errorCatchDialog(e, "")
 				Sakujo = False
 			Finally
-				If Cn Then
+				If OwnCn Then
 					Db_Access.Dbo_Close()
 				End If
 			End Try
@@ -200,7 +200,7 @@ Partial Public Class mstAccessCommon
 		''' sanshoError value.
 		''' </summary>
 		Public Function Sansho() As mstAccessCommon.sanshoError
-			Dim Cn As Boolean = False
+			Dim OwnCn As Boolean = False
 			Dim OrSet As ADODB.Recordset
 			Dim strSql As String
 			Try
@@ -216,7 +216,7 @@ Partial Public Class mstAccessCommon
 						Sansho = sanshoError.errorOther
 						Exit Function
 					End If
-					Cn = True
+					OwnCn = True
 				End If
 				strSql = "Select * From MSTHKNCOMP Where HKNCOMP_CD=" & mHKNCOMP_CD.ToString
 				OrSet = New ADODB.Recordset
@@ -249,7 +249,7 @@ Partial Public Class mstAccessCommon
 				Call dialogCommon.errorCatchDialog(e, "")
 				Sansho = sanshoError.errorOther
 			Finally
-				If Cn Then
+				If OwnCn Then
 					Db_Access.Dbo_Close()
 				End If
 			End Try
@@ -293,7 +293,7 @@ Partial Public Class mstAccessCommon
 		''' Same insert and update rules as the insurance company table, keyed by mSHAKEN_KBN.
 		''' </summary>
 		Public Function Toroku(ByVal torokuFlg As mstAccessCommon.trkFlg) As Boolean
-			Dim Cn As Boolean = False
+			Dim OwnCn As Boolean = False
 			Dim OrSet As ADODB.Recordset
 			Dim strSql As String
 			'追加・変更を選択
@@ -304,7 +304,7 @@ Partial Public Class mstAccessCommon
 						Toroku = False
 						Exit Function
 					End If
-					Cn = True
+					OwnCn = True
 				End If
 				strSql = "Select * From MSTSHAKEN Where SHAKEN_KBN=" & mSHAKEN_KBN.ToString
 				OrSet = New ADODB.Recordset
@@ -354,7 +354,7 @@ Partial Public Class mstAccessCommon
 				Call dialogCommon.errorCatchDialog(e, "")
 				Toroku = False
 			Finally
-				If Cn Then
+				If OwnCn Then
 					Db_Access.Dbo_Close()
 				End If
 			End Try
@@ -365,7 +365,7 @@ Partial Public Class mstAccessCommon
 		''' returns False.
 		''' </summary>
 		Public Function Sakujo() As Boolean
-			Dim Cn As Boolean = False
+			Dim OwnCn As Boolean = False
 			Dim OrSet As ADODB.Recordset
 			Dim strSql As String
 			Try
@@ -375,7 +375,7 @@ Partial Public Class mstAccessCommon
 						Sakujo = False
 						Exit Function
 					End If
-					Cn = True
+					OwnCn = True
 				End If
 				strSql = "Select * From MSTSHAKEN Where SHAKEN_KBN=" & mSHAKEN_KBN.ToString
 				OrSet = New ADODB.Recordset
@@ -394,7 +394,7 @@ Partial Public Class mstAccessCommon
 				Call dialogCommon.errorCatchDialog(e, "")
 				Sakujo = False
 			Finally
-				If Cn Then
+				If OwnCn Then
 					Db_Access.Dbo_Close()
 				End If
 			End Try
@@ -404,7 +404,7 @@ Partial Public Class mstAccessCommon
 		''' Code 0 gives errorKey. Deleted rows are still loaded and reported as errorDelData.
 		''' </summary>
 		Public Function Sansho() As mstAccessCommon.sanshoError
-			Dim Cn As Boolean = False
+			Dim OwnCn As Boolean = False
 			Dim OrSet As ADODB.Recordset
 			Dim strSql As String
 			Try
@@ -418,7 +418,7 @@ Partial Public Class mstAccessCommon
 						Sansho = sanshoError.errorOther
 						Exit Function
 					End If
-					Cn = True
+					OwnCn = True
 				End If
 				strSql = "Select * From MSTSHAKEN Where SHAKEN_KBN=" & mSHAKEN_KBN.ToString
 				OrSet = New ADODB.Recordset
@@ -444,13 +444,13 @@ Partial Public Class mstAccessCommon
 				OrSet = Nothing
 				' With no Finally block, both the success path and the Catch close the connection.
 				' Any new exit added after connecting must close it too.
-				If Cn Then
+				If OwnCn Then
 					Db_Access.Dbo_Close()
 				End If
 				
 			Catch e As Exception
 				Call dialogCommon.errorCatchDialog(e, "")
-				If Cn Then
+				If OwnCn Then
 					Db_Access.Dbo_Close()
 				End If
 				Sansho = sanshoError.errorOther
@@ -481,7 +481,7 @@ Partial Public Class mstAccessCommon
 		''' </summary>
 		Public Sub New()
 			MyBase.New()
-			Dim Cn As Boolean = False
+			Dim OwnCn As Boolean = False
 			Dim i As Integer
 			
 			i = 0
@@ -494,7 +494,7 @@ Partial Public Class mstAccessCommon
 					If Db_Access.Dbo_Connect = False Then
 						Exit Sub
 					End If
-					Cn = True
+					OwnCn = True
 				End If
 				' Deleted rows (KS_SB 9) are left out and rows come in code order, so array index
 				' order follows SHAKEN_KBN.
@@ -528,7 +528,7 @@ Partial Public Class mstAccessCommon
 				End If
 				OrSet.Close()
 				OrSet = Nothing
-				If Cn Then
+				If OwnCn Then
 					Db_Access.Dbo_Close()
 				End If
 			Catch e As Exception
@@ -536,7 +536,7 @@ Partial Public Class mstAccessCommon
 				' Nothing is handed out.
 				Call dialogCommon.errorCatchDialog(e, "")
 				recCnt = 0
-				If Cn Then
+				If OwnCn Then
 					Db_Access.Dbo_Close()
 				End If
 			End Try

@@ -33,7 +33,7 @@ Partial Public Class mstAccessCommon
 
             ' i indexes mLISTCTRL_ITEM while the item rows are copied in.
             Dim i As Short = 0
-            Dim Ds_Open As Boolean = False
+            Dim OwnCn As Boolean = False
             'ADODB
             Dim Rs As ADODB.Recordset
             Dim Sql As String
@@ -54,7 +54,7 @@ Partial Public Class mstAccessCommon
                         Sansho = sanshoError.errorOther
                         Exit Try
                     Else
-                        Ds_Open = True
+                        OwnCn = True
                     End If
                 End If
 
@@ -138,7 +138,7 @@ Partial Public Class mstAccessCommon
                 Sansho = sanshoError.errorOther
             Finally
                 ' This runs on every exit path, including Exit Try and exceptions.
-                If Ds_Open Then Call Db_Access.Dbo_Close()
+                If OwnCn Then Call Db_Access.Dbo_Close()
             End Try
 
         End Function
@@ -263,7 +263,7 @@ Partial Public Class mstAccessCommon
             ' The mode decides what is written. Insert or Auto adds the record when it is missing.
             ' Update or Auto overwrites it when it exists. Any other combination returns False
             ' without writing.
-            Dim Ds_Open As Boolean = False
+            Dim OwnCn As Boolean = False
             'ADODB
             Dim Ds As ADODB.Recordset
             Dim Sql As String
@@ -276,7 +276,7 @@ Partial Public Class mstAccessCommon
                         Toroku = False
                         Exit Try
                     Else
-                        Ds_Open = True
+                        OwnCn = True
                     End If
                 End If
 
@@ -423,7 +423,7 @@ Partial Public Class mstAccessCommon
                 dialogCommon.errorCatchDialog(ex, "")
                 Toroku = False
             Finally
-                If Ds_Open Then Call Db_Access.Dbo_Close()
+                If OwnCn Then Call Db_Access.Dbo_Close()
             End Try
 
         End Function
@@ -438,7 +438,7 @@ Partial Public Class mstAccessCommon
             ' Soft delete: the row stays in the table with KS_SB set to 9 and the deletion date
             ' stamped. No other field changes. After this, Auto mode in Toroku refuses to
             ' overwrite the row. A missing row returns False.
-            Dim Ds_Open As Boolean = False
+            Dim OwnCn As Boolean = False
             'ADODB
             Dim Ds As ADODB.Recordset
             Dim Sql As String
@@ -451,7 +451,7 @@ Partial Public Class mstAccessCommon
                         Sakujo = False
                         Exit Try
                     Else
-                        Ds_Open = True
+                        OwnCn = True
                     End If
                 End If
 
@@ -480,7 +480,7 @@ Partial Public Class mstAccessCommon
                 dialogCommon.errorCatchDialog(ex, "")
                 Sakujo = False
             Finally
-                If Ds_Open Then Call Db_Access.Dbo_Close()
+                If OwnCn Then Call Db_Access.Dbo_Close()
             End Try
 
         End Function

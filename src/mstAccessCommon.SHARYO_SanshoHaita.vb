@@ -24,7 +24,7 @@ Partial Public Class mstAccessCommon
 			' 99 on a connection or read error.
 			Dim RecodeSelect As Recordset
 			Dim strSelect As String
-			Dim AlreadyConnected As Boolean
+			Dim OwnCn As Boolean
 			
 			Try 
 				
@@ -38,7 +38,7 @@ Partial Public Class mstAccessCommon
 					Exit Function
 				End If
 				
-				AlreadyConnected = False
+				OwnCn = False
 				'２重オープン回避
 				If Db_Access.Cn Is Nothing Then
 					If Db_Access.Dbo_Connect() = False Then
@@ -47,7 +47,7 @@ Partial Public Class mstAccessCommon
 					Else
 						' The flag is true only when this call opened the connection. Only then is
 						' it closed here, so a connection opened by the caller stays open.
-						AlreadyConnected = True
+						OwnCn = True
 					End If
 				End If
 				
@@ -143,14 +143,14 @@ Partial Public Class mstAccessCommon
 				
 				' This path is reached whether or not a record was found, so the recordset is
 				' always closed before this point.
-				If AlreadyConnected = True Then
+				If OwnCn = True Then
 					Db_Access.Dbo_Close()
 				End If
 				
 			Catch excp As Exception 
 				
 				dialogCommon.errorCatchDialog(excp, "")
-				If AlreadyConnected = True Then
+				If OwnCn = True Then
 					Db_Access.Dbo_Close()
 				End If
 				Sansho = 99
@@ -175,11 +175,11 @@ Partial Public Class mstAccessCommon
 			' 0. A record marked deleted and not held returns 99, the same value as an error.
 			Dim RecodeSelect As Recordset
 			Dim strSelect As String
-			Dim AlreadyConnected As Boolean
+			Dim OwnCn As Boolean
 			
 			Try 
 				
-				AlreadyConnected = False
+				OwnCn = False
 				
 				'２重オープン回避
 				If Db_Access.Cn Is Nothing Then
@@ -187,7 +187,7 @@ Partial Public Class mstAccessCommon
 						HAITASansho = 99
 						Exit Function
 					Else
-						AlreadyConnected = True
+						OwnCn = True
 					End If
 				End If
 				
@@ -277,7 +277,7 @@ Partial Public Class mstAccessCommon
 						HAITASansho = 99
 						RecodeSelect.Close()
 						RecodeSelect = Nothing
-						If AlreadyConnected = True Then
+						If OwnCn = True Then
 							Db_Access.Dbo_Close()
 						End If
 						Exit Function
@@ -288,7 +288,7 @@ Partial Public Class mstAccessCommon
 					If mMNT_FLG = 1 Then
 						RecodeSelect.Close()
 						RecodeSelect = Nothing
-						If AlreadyConnected = True Then
+						If OwnCn = True Then
 							Db_Access.Dbo_Close()
 						End If
 						HAITASansho = 2
@@ -323,7 +323,7 @@ Partial Public Class mstAccessCommon
 					HAITASansho = 0
 				End If
 				
-				If AlreadyConnected = True Then
+				If OwnCn = True Then
 					Db_Access.Dbo_Close()
 				End If
 				
@@ -331,7 +331,7 @@ Partial Public Class mstAccessCommon
 				
 				dialogCommon.errorCatchDialog(excp, "")
 				Db_Access.Rs_Close(RecodeSelect)
-				If AlreadyConnected = True Then
+				If OwnCn = True Then
 					Db_Access.Dbo_Close()
 				End If
 				
@@ -353,11 +353,11 @@ Partial Public Class mstAccessCommon
 			' matches the record added when none existed.
 			Dim RecodeSelect As Recordset
 			Dim strSelect As String
-			Dim AlreadyConnected As Boolean
+			Dim OwnCn As Boolean
 			
 			Try 
 				
-				AlreadyConnected = False
+				OwnCn = False
 				
 				'２重オープン回避
 				If Db_Access.Cn Is Nothing Then
@@ -365,7 +365,7 @@ Partial Public Class mstAccessCommon
 						Haita_Reset = False
 						Exit Function
 					Else
-						AlreadyConnected = True
+						OwnCn = True
 					End If
 				End If
 				
@@ -390,7 +390,7 @@ Partial Public Class mstAccessCommon
 				RecodeSelect.Close()
 				RecodeSelect = Nothing
 				
-				If AlreadyConnected = True Then
+				If OwnCn = True Then
 					Db_Access.Dbo_Close()
 				End If
 				
@@ -400,7 +400,7 @@ Partial Public Class mstAccessCommon
 			Catch excp As Exception 
 				
 				dialogCommon.errorCatchDialog(excp, "")
-				If AlreadyConnected = True Then
+				If OwnCn = True Then
 					Db_Access.Dbo_Close()
 				End If
 				
