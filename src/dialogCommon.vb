@@ -28,7 +28,7 @@ Module dialogCommon
 			' entry.
 			msg = "処理名:" & e.TargetSite.Name & vbCrLf & e.Message
 			'基本ダイアログ表示
-			MessageBox.Show(msg, progName, CType(MessageBoxButtons.OK, System.Windows.Forms.MessageBoxButtons), CType(MessageBoxIcon.Error, System.Windows.Forms.MessageBoxIcon))
+			MessageBox.Show(msg, progName, MessageBoxButtons.OK, MessageBoxIcon.Error)
 			'エラーログ出力 存在すれば追記 なければ新規作成
 			fname = System.IO.Directory.GetCurrentDirectory & fname
 			'-- 表示メッセージ編集
@@ -287,7 +287,6 @@ Module dialogCommon
 			Case Else
 				strMsg = excSubMsg & "。（警告メッセージ未登録）"
 		End Select
-		strMsg = strMsg
 		'　共通ダイアログ機能コール
 		MessageBox.Show( _
 				strMsg, _
@@ -343,136 +342,131 @@ Module dialogCommon
             As System.Windows.Forms.DialogResult
         '--- 宣言 ---
         Dim strMsg As String    '//編集用メッセージ
-        ' Raw values are cast to the Windows Forms enums at the call. For buttons, 0 is OK and 4
-        ' is YesNo. For the icon, 32 is Question and 64 is Information. For the default button, 0
-        ' is the first button and 256 the second. ibtnDef holds the icon and iKigo the default
-        ' button.
-        Dim iBtn As Integer = 0    '//ボタン種類
-        Dim iKigo As Integer    '//デフォルトボタン
-        Dim ibtnDef As Integer  '//表示記号
+        Dim buttons As MessageBoxButtons = MessageBoxButtons.OK    '//ボタン種類
+        Dim defaultButton As MessageBoxDefaultButton    '//デフォルトボタン
+        Dim icon As MessageBoxIcon  '//表示記号
         '--- メッセージ番号と呼応するメッセージを生成する ---
         Select Case msgNo
             Case eMSG.MSG_REG
                 strMsg = "登録します。よろしいですか？"
-                iBtn = 4 '(YesNo)
-                ibtnDef = 32
-                iKigo = 0
+                buttons = MessageBoxButtons.YesNo
+                icon = MessageBoxIcon.Question
+                defaultButton = MessageBoxDefaultButton.Button1
             Case eMSG.MSG_PRINT
                 strMsg = subMsg & "印刷します。よろしいですか？"
-                iBtn = 4 '(YesNo)
-                ibtnDef = 32
-                iKigo = 0
+                buttons = MessageBoxButtons.YesNo
+                icon = MessageBoxIcon.Question
+                defaultButton = MessageBoxDefaultButton.Button1
             Case eMSG.MSG_END
                 strMsg = "終了します。よろしいですか？"
-                iBtn = 4 '(YesNo)
-                ibtnDef = 32
+                buttons = MessageBoxButtons.YesNo
+                icon = MessageBoxIcon.Question
                 ' With No as the default button, pressing Enter on this dialog declines rather
                 ' than confirms.
-                iKigo = 256 '(第２ボタンが初期値)
+                defaultButton = MessageBoxDefaultButton.Button2
             Case eMSG.MSG_CANCEL
                 strMsg = "取消します。よろしいですか？"
-                iBtn = 4 '(YesNo)
-                ibtnDef = 32
-                iKigo = 256 '(第２ボタンが初期値)
+                buttons = MessageBoxButtons.YesNo
+                icon = MessageBoxIcon.Question
+                defaultButton = MessageBoxDefaultButton.Button2
             Case eMSG.MSG_INPUTCANCEL
                 strMsg = "画面の入力内容を取消します。よろしいですか？"
-                iBtn = 4 '(YesNo)
-                ibtnDef = 32
-                iKigo = 256 '(第２ボタンが初期値)
+                buttons = MessageBoxButtons.YesNo
+                icon = MessageBoxIcon.Question
+                defaultButton = MessageBoxDefaultButton.Button2
             Case eMSG.MSG_DEL
                 strMsg = subMsg & "削除します。よろしいですか？"
-                iBtn = 4 '(YesNo)
-                ibtnDef = 32
-                iKigo = 256 '(第２ボタンが初期値)
+                buttons = MessageBoxButtons.YesNo
+                icon = MessageBoxIcon.Question
+                defaultButton = MessageBoxDefaultButton.Button2
             Case eMSG.MSG_UPDATE
                 strMsg = "更新処理を実行します。よろしいですか？"
-                iBtn = 4 '(YesNo)
-                ibtnDef = 32
-                iKigo = 0
+                buttons = MessageBoxButtons.YesNo
+                icon = MessageBoxIcon.Question
+                defaultButton = MessageBoxDefaultButton.Button1
             Case eMSG.MSG_COMPLETEUPDATING
                 strMsg = subMsg & "更新処理が終了しました。"
                 ' OK-only dialogs return DialogResult.OK, so a caller testing for Yes never gets a
                 ' match here.
-                iBtn = 0
-                ibtnDef = 64
-                iKigo = 0
+                buttons = MessageBoxButtons.OK
+                icon = MessageBoxIcon.Information
+                defaultButton = MessageBoxDefaultButton.Button1
             Case eMSG.MSG_DISPCANCEL
                 strMsg = subMsg & "画面の表示を取消します。よろしいですか？"
-                iBtn = 4 '(YesNo)
-                ibtnDef = 32
-                iKigo = 256 '(第２ボタンが初期値)
+                buttons = MessageBoxButtons.YesNo
+                icon = MessageBoxIcon.Question
+                defaultButton = MessageBoxDefaultButton.Button2
             Case eMSG.MSG_ADD
                 strMsg = subMsg & "追加します。よろしいですか？"
-                iBtn = 4 '(YesNo)
-                ibtnDef = 32
-                iKigo = 256 '(第２ボタンが初期値)
+                buttons = MessageBoxButtons.YesNo
+                icon = MessageBoxIcon.Question
+                defaultButton = MessageBoxDefaultButton.Button2
             Case eMSG.MSG_SETOK
                 strMsg = subMsg & "に設定しました。"
-                iBtn = 0
-                ibtnDef = 64
-                iKigo = 0
+                buttons = MessageBoxButtons.OK
+                icon = MessageBoxIcon.Information
+                defaultButton = MessageBoxDefaultButton.Button1
             Case eMSG.MSG_REGUPDATE
                 strMsg = "上書きします。よろしいですか？"
-                iBtn = 4 '(YesNo)
-                ibtnDef = 32
-                iKigo = 0
+                buttons = MessageBoxButtons.YesNo
+                icon = MessageBoxIcon.Question
+                defaultButton = MessageBoxDefaultButton.Button1
             Case eMSG.MSG_DAIYO
                 strMsg = subMsg & "代用します。よろしいですか？"
-                iBtn = 4 '(YesNo)
-                ibtnDef = 32
-                iKigo = 0
+                buttons = MessageBoxButtons.YesNo
+                icon = MessageBoxIcon.Question
+                defaultButton = MessageBoxDefaultButton.Button1
             Case eMSG.MSG_REGUPDATE2
                 strMsg = subMsg & "上書きしてよろしいですか？"
-                iBtn = 4 '(YesNo)
-                ibtnDef = 32
-                iKigo = 0
+                buttons = MessageBoxButtons.YesNo
+                icon = MessageBoxIcon.Question
+                defaultButton = MessageBoxDefaultButton.Button1
             Case eMSG.MSG_REG_PRINT
                 ' The text first reports completion and then asks about printing. Yes is the
                 ' answer that asks for printing.
                 strMsg = "更新処理が終了しました。" & subMsg & "伝票を印刷しますか？"
-                iBtn = 4 '(YesNo)
-                ibtnDef = 32
-                iKigo = 0
+                buttons = MessageBoxButtons.YesNo
+                icon = MessageBoxIcon.Question
+                defaultButton = MessageBoxDefaultButton.Button1
             Case eMSG.MSG_SELECTKSGRP
                 strMsg = "作業点数を算出する型式のグループが特定できません。" & vbCrLf & _
                             "選択してください。"
-                iBtn = 0
-                ibtnDef = 64
-                iKigo = 0
+                buttons = MessageBoxButtons.OK
+                icon = MessageBoxIcon.Information
+                defaultButton = MessageBoxDefaultButton.Button1
             Case eMSG.MSG_BACKUP
                 strMsg = "データ退避処理を実行します。よろしいですか？"
-                iBtn = 4 '(YesNo)
-                ibtnDef = 32
-                iKigo = 0
+                buttons = MessageBoxButtons.YesNo
+                icon = MessageBoxIcon.Question
+                defaultButton = MessageBoxDefaultButton.Button1
             Case eMSG.MSG_RESTORE
                 strMsg = "データ復旧処理を実行します。よろしいですか？"
-                iBtn = 4 '(YesNo)
-                ibtnDef = 32
-                iKigo = 0
+                buttons = MessageBoxButtons.YesNo
+                icon = MessageBoxIcon.Question
+                defaultButton = MessageBoxDefaultButton.Button1
             Case eMSG.MSG_COMPLETEBACKUP
                 strMsg = "データ退避処理が終了しました。"
-                iBtn = 0
-                ibtnDef = 64
-                iKigo = 0
+                buttons = MessageBoxButtons.OK
+                icon = MessageBoxIcon.Information
+                defaultButton = MessageBoxDefaultButton.Button1
             Case eMSG.MSG_COMPLETERESTORE
                 strMsg = "データ復旧処理が終了しました。"
-                iBtn = 0
-                ibtnDef = 64
-                iKigo = 0
+                buttons = MessageBoxButtons.OK
+                icon = MessageBoxIcon.Information
+                defaultButton = MessageBoxDefaultButton.Button1
             ' An undefined number still shows an OK dialog and returns OK, never Yes.
             Case Else   '定義されていないメッセージ番号
                 strMsg = subMsg & "。（メッセージ番号未登録）"
-                iBtn = 0    '(OK)
-                ibtnDef = 64
-                iKigo = 0
+                buttons = MessageBoxButtons.OK
+                icon = MessageBoxIcon.Information
+                defaultButton = MessageBoxDefaultButton.Button1
         End Select
-        strMsg = strMsg
         '　共通ダイアログ機能コール
         Return MessageBox.Show( _
                 strMsg, _
                 dialogTtl, _
-                CType(iBtn, System.Windows.Forms.MessageBoxButtons), _
-                CType(ibtnDef, System.Windows.Forms.MessageBoxIcon), _
-                CType(iKigo, System.Windows.Forms.MessageBoxDefaultButton))
+                buttons, _
+                icon, _
+                defaultButton)
     End Function
 End Module
