@@ -147,7 +147,7 @@ Partial Public Class mstAccessCommon
         ''' The stamp date is fixed when the object is created, as an integer of year, month and day
         ''' digits. A save made on a later day still writes the creation day.
         ''' </summary>
-        Private mKS_YMD As Integer = CType(Format(DateAndTime.Now, "yyyyMMdd"), Integer)
+        Private mKS_YMD As Integer = CType(Format(Now, "yyyyMMdd"), Integer)
 
         Private Const nSHOHIYO_CD As String = "SHOHIYO_CD"
         Private Const nSHOHIYO_NM As String = "SHOHIYO_NM"
@@ -349,7 +349,7 @@ Partial Public Class mstAccessCommon
         Public mTATE_PRSTART_PT As Decimal = 0
         Public mPRINT_NM As String = ""
         Public mKS_SB As Byte = 0
-        Private mKS_YMD As Integer = CType(Format(DateAndTime.Now, "yyyyMMdd"), Integer)
+        Private mKS_YMD As Integer = CType(Format(Now, "yyyyMMdd"), Integer)
         ''' <summary>
         ''' The number of entries in mLISTCTRL_ITEM that Toroku writes. The array must hold at least
         ''' this many items.

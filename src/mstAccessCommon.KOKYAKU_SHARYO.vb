@@ -45,7 +45,7 @@ Partial Public Class mstAccessCommon
                 Rs.Open(strSQL, Db_Access.Cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic, -1)
 
                 '**** 顧客有り ****
-                If Rs.[EOF] = False Then
+                If Rs.EOF = False Then
 
                     ' Every field is loaded before the retired and locked checks, so even on
                     ' return 2 or 3 the members hold the stored record. Under Option Strict Off
@@ -192,7 +192,7 @@ Partial Public Class mstAccessCommon
 
                 ' When no row has this code nothing is changed, and the function still returns
                 ' True.
-                If Rs.[EOF] = False Then
+                If Rs.EOF = False Then
                     '**** 解除
                     If Mode = 1 Then
                         Rs.Fields(nMNT_FLG).Value = 0
