@@ -29,12 +29,12 @@ Partial Public Class mstAccessCommon
 			Try 
 				
 				' Default result: found and live. The paths below overwrite it.
-				Sansho = 0
+				Sansho = sanshoError.errorNothing
 				
 				'車両コード=nullならエラー
 				If mSHARYO_CD < 0 Then
 					' Only negative codes are rejected, so zero still goes to the query.
-					Sansho = 1
+					Sansho = sanshoError.errorKey
 					Exit Function
 				End If
 				
@@ -42,7 +42,7 @@ Partial Public Class mstAccessCommon
 				'２重オープン回避
 				If Db_Access.Cn Is Nothing Then
 					If Db_Access.Dbo_Connect() = False Then
-						Sansho = 99
+						Sansho = sanshoError.errorOther
 						Exit Function
 					Else
 						' The flag is true only when this call opened the connection. Only then is
@@ -61,7 +61,7 @@ Partial Public Class mstAccessCommon
 				If RecodeSelect.EOF = True Then
 					' The fields keep whatever values they held before, because nothing is read
 					' when the record is absent.
-					Sansho = 2
+					Sansho = sanshoError.errorNoData
 				Else
 					'取得
 					mSHANO_RIKUUN = RecodeSelect.Fields(nSHANO_RIKUUN).Value
@@ -134,7 +134,7 @@ Partial Public Class mstAccessCommon
 					' KS_SB 9 marks the record deleted. The fields are still filled, so the caller
 					' can show the data.
 					If mKS_SB = KS_SB_DEL Then
-						Sansho = 3
+						Sansho = sanshoError.errorDelData
 					End If
 				End If
 				
@@ -153,7 +153,7 @@ Partial Public Class mstAccessCommon
 				If OwnCn = True Then
 					Db_Access.Dbo_Close()
 				End If
-				Sansho = 99
+				Sansho = sanshoError.errorOther
 			End Try
 			
 		End Function

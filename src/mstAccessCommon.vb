@@ -406,22 +406,22 @@ Partial Public Class mstAccessCommon
 
             Try
 
-                ' Return codes are KS_SB_INI (0) for a live row found, 1 for a negative code, 2
-                ' for no row, 3 for a soft-deleted row (its fields are still loaded), and 99 for a
-                ' connection failure or exception. Code 1 here means a rejected key, not
-                ' KS_SB_USER.
-                Sansho = KS_SB_INI
+                ' Return codes are the sanshoError values as a Byte: errorNothing (0) for a live
+                ' row found, errorKey (1) for a negative code, errorNoData (2) for no row,
+                ' errorDelData (3) for a soft-deleted row (its fields are still loaded), and
+                ' errorOther (99) for a connection failure or exception.
+                Sansho = sanshoError.errorNothing
 
                 ' Negative codes are rejected before any connection is opened; zero is still
                 ' looked up.
                 If mKOKYAKU_CD < 0 Then
-                    Sansho = 1
+                    Sansho = sanshoError.errorKey
                     Exit Function
                 End If
 
                 If Cn Is Nothing Then
                     If Dbo_Connect() = False Then
-                        Sansho = 99
+                        Sansho = sanshoError.errorOther
                         Exit Function
                     End If
                     SysCn = True
@@ -435,7 +435,7 @@ Partial Public Class mstAccessCommon
                 Call Rs.Open(Sql, Cn, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
 
                 If Rs.EOF = True Then
-                    Sansho = 2
+                    Sansho = sanshoError.errorNoData
                 Else
 
                     ' With Option Strict Off each Variant is converted to the member's type. A
@@ -491,7 +491,7 @@ Partial Public Class mstAccessCommon
 
                     ' Deleted rows are still read into the members; only the return code tells the
                     ' caller.
-                    If mKS_SB = KS_SB_DEL Then Sansho = 3
+                    If mKS_SB = KS_SB_DEL Then Sansho = sanshoError.errorDelData
 
                 End If
 
@@ -508,7 +508,7 @@ Partial Public Class mstAccessCommon
 
                 If SysCn = True Then Call Dbo_Close()
 
-                Sansho = 99
+                Sansho = sanshoError.errorOther
 
             End Try
 
