@@ -6,8 +6,7 @@ Imports ADODB
 Partial Public Class mstAccessCommon
 	
 	''' <summary>
-	''' Status values stored in KS_SB. KS_SB_DEL marks a soft-deleted row, and Sansho returns
-	''' KS_SB_INI when a live row is found.
+	''' Status values stored in KS_SB. KS_SB_DEL marks a soft-deleted row.
 	''' </summary>
 	Public Const KS_SB_INI As Byte = 0
 	Public Const KS_SB_USER As Byte = 1
